@@ -1,0 +1,16 @@
+Imports Act.Framework
+Imports Act.Framework.CustomEntities
+Imports Act.Framework.Contacts
+Imports Act.Framework.Lookups
+
+''' <summary>
+''' Typed sub-entity class that lets a sub-entity manager return rows of this table.
+''' </summary>
+Public Class tblKCIPDFMap
+    Inherits CustomSubEntity
+
+    Public Sub New(ByVal state As CustomSubEntityInitializationState)
+        MyBase.New(state)
+    End Sub
+
+End Class
