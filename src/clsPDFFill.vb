@@ -19,6 +19,26 @@ Public Class clsPDFFill
     End Sub
 
     ''' <summary>
+    ''' Fills each field of the template that has a mapping for this form, from the merged contact or,
+    ''' where the mapping's My Record switch is "Y", from the user's own record, and saves the result to
+    ''' outFilePath. Fields without a mapping keep the template's value.
+    ''' </summary>
+    Public Sub MergePDF(ByVal outFilePath As String, ByVal formName As String, ByVal pContact As Contact)
+        cContact = pContact
+        myContact = myPreferences.MyRecord
+        myMapfile = New clsKCIPDFMap(ActFwk, ActApp, myPreferences)
+
+        Dim Document As New O2S.Components.PDF4NET.PDFDocument(myPDFFile)
+        For i As Integer = 0 To Document.Form.Fields.Count - 1
+            myMapfile.GetFormVariable(formName, Document.Form.Fields(i).Name)
+            If Trim(myMapfile.PDFFieldName) <> "" Then
+                Document.Form.Fields(i).Value = CheckSpecialField(Document.Form.Fields(i).Name, myMapfile.MyRecordSwitch = "Y")
+            End If
+        Next i
+        Document.Save(outFilePath)
+    End Sub
+
+    ''' <summary>
     ''' Reads the field named by myMapfile.ACTCombined; wFieldName is not used. UseMyContact picks
     ''' myContact instead of cContact.
     ''' </summary>

@@ -439,6 +439,6 @@ Public Class frmPDFMerge
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim oBrowse As clsBrowse
         oBrowse = New clsBrowse
-        oBrowse.FileDialog(txtEmailTemplate, clsBrowse.FileType.eDocument, ActApp.ActFramework.SupplementalFileManager.Workgroup.Path & "\Templates")
+        oBrowse.FileDialog(txtEmailTemplate, clsBrowse.BrowseFileType.ADTFiles, ActApp.ActFramework.SupplementalFileManager.Workgroup.Path & "\Templates")
     End Sub
 End Class
