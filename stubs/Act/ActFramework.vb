@@ -10,11 +10,15 @@ Namespace Act.Framework
         Public Sub New()
         End Sub
 
-        ''' <summary>The host's logon: opens the database file and signs the user in.</summary>
+        ''' <summary>
+        ''' The host's logon: opens the database file and signs the user in (Nothing: the first
+        ''' administrator).
+        ''' </summary>
         Friend Sub LogOn(ByVal databaseFile As String, ByVal workgroupPath As String, ByVal userLogOn As String)
             Store = New CrmStore(databaseFile)
             pWorkgroupPath = workgroupPath
-            UserRow = Store.Contacts.Elements("record").FirstOrDefault(Function(r) CrmStore.Same(r.@logon, userLogOn))
+            UserRow = Store.Contacts.Elements("record").FirstOrDefault(
+                Function(r) If(userLogOn Is Nothing, r.@role = "Administrator", CrmStore.Same(r.@logon, userLogOn)))
             If UserRow Is Nothing Then Throw New ArgumentException("No such user: " & userLogOn)
         End Sub
 

@@ -1,0 +1,148 @@
+Imports System.IO
+Imports System.Threading
+Imports Act.UI
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' One host session as the start makes it (Host.Start), on its own UI (STA) thread, with a fresh
+''' working copy of the CRM database, workgroup and mail folders under a temporary folder.
+''' </summary>
+Public Class Session
+    Public ReadOnly Data As String = Path.Combine(Path.GetTempPath(), "dalvetor-" & Guid.NewGuid().ToString("N"))
+    Public App As ActApplication
+
+    Public ReadOnly Property Templates As String
+        Get
+            Return Path.Combine(Data, "Workgroup", "Templates")
+        End Get
+    End Property
+
+    Public ReadOnly Property Mail(ByVal folder As String) As String()
+        Get
+            Dim dir As String = Path.Combine(Data, "Outlook", folder)
+            Return If(Directory.Exists(dir), Directory.GetFiles(dir).Select(AddressOf File.ReadAllText).ToArray(), {})
+        End Get
+    End Property
+
+    ''' <summary>Runs body on a new UI thread with the user (Nothing: the administrator) logged on.</summary>
+    Public Shared Sub Run(ByVal body As Action(Of Session), Optional ByVal user As String = Nothing, Optional ByVal prepare As Action(Of Session) = Nothing)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Dim s As New Session
+                                Try
+                                    Directory.CreateDirectory(s.Templates)
+                                    Environment.SetEnvironmentVariable("OUTLOOK_ROOT", Path.Combine(s.Data, "Outlook"))
+                                    If prepare IsNot Nothing Then prepare(s)
+                                    s.App = Host.Start(user, s.Data)
+                                    body(s)
+                                Catch ex As Exception
+                                    failure = ex
+                                Finally
+                                    s.App?.Close()
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Clicks an item of the host window's menu bar, e.g. Click("Tools", "PDF Merge Setup").</summary>
+    Public Sub Click(ByVal menu As String, ByVal item As String)
+        MenuItem(menu, item).PerformClick()
+    End Sub
+
+    Public Function MenuItem(ByVal menu As String, ByVal item As String) As ToolStripItem
+        Dim top As ToolStripMenuItem = App.MainMenuStrip.Items.Cast(Of ToolStripMenuItem)().Single(Function(m) m.Text = menu)
+        Return top.DropDownItems.Cast(Of ToolStripItem)().SingleOrDefault(Function(i) i.Text = item)
+    End Function
+
+    ''' <summary>The contacts of the host window, as (full name, row).</summary>
+    Public Sub SelectContacts(ParamArray names As String())
+        Dim grid As DataGridView = App.grdContacts
+        grid.ClearSelection()
+        For Each r As DataGridViewRow In grid.Rows
+            If names.Contains(CStr(r.Cells(0).Value)) Then
+                If grid.SelectedRows.Count = 0 Then grid.CurrentCell = r.Cells(0)
+                r.Selected = True
+            End If
+        Next
+    End Sub
+
+    Public Function Database() As XElement
+        Return XDocument.Load(Path.Combine(Data, "crm.xml")).Root
+    End Function
+End Class
+
+''' <summary>
+''' Plays the user's part in modal dialogs: each step waits for the newest modal window, answers a
+''' message box or acts on a form of the given type. Message box texts are kept in Messages. A
+''' window that no step expects is closed after ten seconds, so a test fails instead of hanging.
+''' </summary>
+Public Class Dialogs
+    Implements IDisposable
+    Private ReadOnly Steps As New Queue(Of Func(Of Form, Action))
+    Private ReadOnly Ticker As New Windows.Forms.Timer With {.Interval = 50}
+    Private Idle As Integer
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Sub New()
+        AddHandler Ticker.Tick, AddressOf Tick
+        Ticker.Start()
+    End Sub
+
+    Private Shared Function IsMessageBox(ByVal f As Form) As Boolean
+        Return f.GetType().Name.Contains("MessageBox")
+    End Function
+
+    Private Shared Function Text(ByVal f As Form) As String
+        Return CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f))
+    End Function
+
+    ''' <summary>Answers the next message box.</summary>
+    Public Function Answer(ByVal result As DialogResult) As Dialogs
+        Steps.Enqueue(Function(f) If(IsMessageBox(f), Sub()
+                                                           Messages.Add(Text(f))
+                                                           f.DialogResult = result
+                                                       End Sub, Nothing))
+        Return Me
+    End Function
+
+    ''' <summary>Acts on the next modal window of type T.</summary>
+    Public Function OnForm(Of T As Form)(ByVal action As Action(Of T)) As Dialogs
+        Steps.Enqueue(Function(f) If(TypeOf f Is T, Sub() action(CType(f, T)), Nothing))
+        Return Me
+    End Function
+
+    ''' <summary>True when every step has run; otherwise fails with the messages seen.</summary>
+    Public Sub AssertDone()
+        Assert.True(Steps.Count = 0, "Steps left; messages: " & String.Join(" | ", Messages))
+    End Sub
+
+    ''' <summary>
+    ''' A step runs after the tick returns, from the dialog's own message loop, so that the dialogs it
+    ''' opens are answered by later ticks.
+    ''' </summary>
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+        If newest Is Nothing Then Idle = 0 : Exit Sub
+        Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
+        If act IsNot Nothing Then
+            Idle = 0
+            Steps.Dequeue()
+            newest.BeginInvoke(act)
+            Exit Sub
+        End If
+        Idle += 1
+        If Idle > 200 Then
+            Messages.Add("UNEXPECTED " & newest.GetType().Name & ": " & If(IsMessageBox(newest), Text(newest), newest.Text))
+            newest.DialogResult = DialogResult.Cancel
+            Idle = 0
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ticker.Dispose()
+    End Sub
+End Class
