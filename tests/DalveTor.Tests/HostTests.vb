@@ -31,4 +31,17 @@ Public Class HostTests
                     End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SetupSavesThePreferencesAndTheDefaultSystemFields()
+        Session.Run(Sub(s)
+                        s.SetUpPlugin()
+                        Dim db = s.Database()
+                        Dim setup = db.Elements("table").Single(Function(t) t.@name = "tblSOLVALIASetup").Elements("record").Single()
+                        Assert.Equal("Chris Martin", setup.@ADMINRECORD)
+                        Assert.Equal("1", setup.@contacts)
+                        Dim sys = db.Elements("table").Single(Function(t) t.@name = "tblKCISYSFlds").Elements("record")
+                        Assert.Equal(7, sys.Count())
+                    End Sub)
+    End Sub
+
 End Class

@@ -40,6 +40,7 @@ Public Class Session
                                     failure = ex
                                 Finally
                                     s.App?.Close()
+                                    s.App?.Dispose()
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
@@ -70,6 +71,29 @@ Public Class Session
         Next
     End Sub
 
+    ''' <summary>
+    ''' Sets the plug-in up as a user does in PDF Merge Setup: creates the custom tables, picks the
+    ''' administrator (which creates the default system fields) and closes, which saves the preferences.
+    ''' </summary>
+    Public Sub SetUpPlugin(Optional ByVal admin As String = "Chris Martin")
+        Using d As New Dialogs
+            d.Answer(DialogResult.Yes)
+            For i As Integer = 1 To 3
+                d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
+            Next
+            d.OnForm(Of frmSetup)(Sub(f) f.cboACTAdministrator.Text = admin)
+            d.Answer(DialogResult.Yes)
+            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
+            Click("Tools", "PDF Merge Setup")
+            d.AssertDone()
+        End Using
+    End Sub
+
+    ''' <summary>Copies a template of the test data into the workgroup's Templates folder.</summary>
+    Public Sub AddTemplate(ByVal name As String)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name), Path.Combine(Templates, name))
+    End Sub
+
     Public Function Database() As XElement
         Return XDocument.Load(Path.Combine(Data, "crm.xml")).Root
     End Function
@@ -85,6 +109,7 @@ Public Class Dialogs
     Private ReadOnly Steps As New Queue(Of Func(Of Form, Action))
     Private ReadOnly Ticker As New Windows.Forms.Timer With {.Interval = 50}
     Private Idle As Integer
+    Private ReadOnly Seen As New List(Of Form)
     Public ReadOnly Messages As New List(Of String)
 
     Public Sub New()
@@ -127,6 +152,7 @@ Public Class Dialogs
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If newest Is Nothing Then Idle = 0 : Exit Sub
+        If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
             Idle = 0
@@ -142,7 +168,14 @@ Public Class Dialogs
         End If
     End Sub
 
+    ''' <summary>
+    ''' Disposes the dialogs seen, which the code leaves undisposed: Mono's finalizer of a dialog whose
+    ''' owner is already finalized crashes the runtime.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Ticker.Dispose()
+        For i As Integer = Seen.Count - 1 To 0 Step -1
+            Seen(i).Dispose()
+        Next
     End Sub
 End Class
