@@ -135,13 +135,10 @@ Namespace Act.Framework.CustomEntities
             End Get
         End Property
 
-        Default Public Property Item(ByVal index As Integer) As T
+        Default Public ReadOnly Property Item(ByVal index As Integer) As T
             Get
                 Return Items(index)
             End Get
-            Set(ByVal value As T)
-                Throw New NotSupportedException()
-            End Set
         End Property
 
         Private Property ListItem(ByVal index As Integer) As Object Implements IList.Item

@@ -5,8 +5,6 @@
 ' is read from the request's body (its first element) and must agree with the SOAPAction header; any other
 ' request gets a SOAP fault. It listens on http://localhost:8731/ (the addresses in My.Settings).
 ' In-process: Using LicenseServer.Start() ... End Using. From the command line: mono LicenseServer.exe.
-Option Strict On
-
 Imports System
 Imports System.Net
 Imports System.Security
