@@ -134,6 +134,19 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>
+    ''' Types text into the next VB InputBox (on Mono a plain Form with one TextBox) and presses
+    ''' OK; its prompt goes to Messages.
+    ''' </summary>
+    Public Function Input(ByVal text As String) As Dialogs
+        Steps.Enqueue(Function(f) If(f.GetType() Is GetType(Form), Sub()
+                                                                       Messages.Add(f.Controls.OfType(Of Label)().Single().Text)
+                                                                       f.Controls.OfType(Of TextBox)().Single().Text = text
+                                                                       f.DialogResult = DialogResult.OK
+                                                                   End Sub, Nothing))
+        Return Me
+    End Function
+
     ''' <summary>Acts on the next modal window of type T.</summary>
     Public Function OnForm(Of T As Form)(ByVal action As Action(Of T)) As Dialogs
         Steps.Enqueue(Function(f) If(TypeOf f Is T, Sub() action(CType(f, T)), Nothing))
@@ -152,6 +165,8 @@ Public Class Dialogs
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If newest Is Nothing Then Idle = 0 : Exit Sub
+        ' Not before the window is shown: Load may still run, letting the tick in through DoEvents.
+        If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(newest)) Then Exit Sub
         If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
