@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class LicenseTests
     Private Shared ReadOnly Keys As String() = {"Software\Microsoft\Windows\Currentversion", "Software\SOLVALIA\PDFMerge"}
-    Private Const Ask As String = "Do you have your email address and license No?"
+    Private Const Ask As String = "Do you have your email address and license No?", glb As String = "DalveTor"
 
     ''' <summary>Runs body, then puts InstallDate back in both keys as found (absent: deleted).</summary>
     Private Shared Sub KeepingInstallDate(ByVal body As Action)
@@ -109,24 +109,26 @@ Public Class LicenseTests
                             d.OnForm(Of frmSetup)(Sub(f) f.mnuAbout.PerformClick())
                             d.OnForm(Of frmSplash)(Sub(f)
                                                        shown = {f.txtVersion.Text, f.txtACTVersion.Text, f.lblLicensedTo.Text, f.lblMachineName.Text, f.lblInstallDate.Text, CStr(f.btnClose.Visible)}
-                                                       f.btnUnlock.PerformClick()
-                                                       f.btnUnlock.PerformClick()
-                                                       f.btnUnlock.PerformClick()
+                                                       For i As Integer = 1 To 4
+                                                           f.btnUnlock.PerformClick()
+                                                       Next
                                                        f.btnClose.PerformClick()
                                                    End Sub)
                             d.Answer(DialogResult.No).Input("12345").Answer(DialogResult.OK)
                             d.Answer(DialogResult.No).Input("")
+                            d.Answer(DialogResult.No).Input("abc").Answer(DialogResult.OK)
                             d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
                             d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
                             s.Click("Tools", "PDF Merge Setup")
                             d.AssertDone()
-                            Assert.Equal({Ask, "Enter Unlock Code", "Invalid Key Code, Please Try Again", Ask, "Enter Unlock Code", Ask}, d.Messages.Take(6))
-                            Assert.StartsWith("Internet Activation is not possible without internet connectivity.", d.Messages(6))
-                            Assert.Equal(7, d.Messages.Count)
+                            Assert.Equal({Ask, "Enter Unlock Code", "Invalid Key Code, Please Try Again", Ask, "Enter Unlock Code",
+                                          Ask, "Enter Unlock Code", "Problem With Registration", Ask}, d.Messages.Take(9))
+                            Assert.StartsWith("Internet Activation is not possible without internet connectivity.", d.Messages(9))
+                            Assert.Equal(10, d.Messages.Count)
                         End Using
                         Dim v = FileVersionInfo.GetVersionInfo(GetType(frmSplash).Assembly.Location)
                         Assert.Equal({"Version: " & v.FileMajorPart & "." & v.FileMinorPart, "ACT Version: " & s.App.ProductVersion, "Demo Copy",
-                                      "Machine Name: " & UCase(Environment.MachineName), Format(Now, "MM/dd/yyyy"), "True"}, shown)
+                                      "Machine Name: " & UCase(Environment.MachineName), Date.ParseExact(InstallDates()(1), "yyyyMMdd", Nothing).ToString("MM\/dd\/yyyy"), "True"}, shown)
                     End Sub)
     End Sub
 
@@ -175,5 +177,4 @@ Public Class LicenseTests
                     End Sub)
     End Sub
 
-    Private Const glb As String = "DalveTor"
 End Class
