@@ -108,7 +108,7 @@ Public Class LicenseTests
                         Using d As New Dialogs
                             d.OnForm(Of frmSetup)(Sub(f) f.mnuAbout.PerformClick())
                             d.OnForm(Of frmSplash)(Sub(f)
-                                                       shown = {f.txtVersion.Text, f.txtACTVersion.Text, f.lblLicensedTo.Text, f.lblMachineName.Text, f.lblInstallDate.Text, CStr(f.btnClose.Visible)}
+                                                       shown = {f.txtVersion.Text, f.txtACTVersion.Text, f.lblLicensedTo.Text, f.lblMachineName.Text, f.lblInstallDate.Text, f.btnClose.Visible & " " & f.btnUnlock.Visible}
                                                        For i As Integer = 1 To 4
                                                            f.btnUnlock.PerformClick()
                                                        Next
@@ -128,7 +128,7 @@ Public Class LicenseTests
                         End Using
                         Dim v = FileVersionInfo.GetVersionInfo(GetType(frmSplash).Assembly.Location)
                         Assert.Equal({"Version: " & v.FileMajorPart & "." & v.FileMinorPart, "ACT Version: " & s.App.ProductVersion, "Demo Copy",
-                                      "Machine Name: " & UCase(Environment.MachineName), Date.ParseExact(InstallDates()(1), "yyyyMMdd", Nothing).ToString("MM\/dd\/yyyy"), "True"}, shown)
+                                      "Machine Name: " & UCase(Environment.MachineName), Date.ParseExact(InstallDates()(1), "yyyyMMdd", Nothing).ToString("MM\/dd\/yyyy"), "True True"}, shown)
                     End Sub)
     End Sub
 
