@@ -134,6 +134,19 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>
+    ''' Types text into the next VB InputBox (on Mono a plain Form with one TextBox) and presses
+    ''' OK; its prompt goes to Messages.
+    ''' </summary>
+    Public Function Input(ByVal text As String) As Dialogs
+        Steps.Enqueue(Function(f) If(f.GetType() Is GetType(Form), Sub()
+                                                                       Messages.Add(f.Controls.OfType(Of Label)().Single().Text)
+                                                                       f.Controls.OfType(Of TextBox)().Single().Text = text
+                                                                       f.DialogResult = DialogResult.OK
+                                                                   End Sub, Nothing))
+        Return Me
+    End Function
+
     ''' <summary>Acts on the next modal window of type T.</summary>
     Public Function OnForm(Of T As Form)(ByVal action As Action(Of T)) As Dialogs
         Steps.Enqueue(Function(f) If(TypeOf f Is T, Sub() action(CType(f, T)), Nothing))
