@@ -111,6 +111,7 @@ Public Class Dialogs
     Private Idle As Integer
     Private ReadOnly Seen As New List(Of Form)
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Thrown As New List(Of String)
 
     Public Sub New()
         AddHandler Ticker.Tick, AddressOf Tick
@@ -140,9 +141,26 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>
+    ''' Chooses a file in the next file dialog (Mono's own window of an OpenFileDialog or SaveFileDialog)
+    ''' as a user does: types the full path into its file name box and presses its Open (Save) button.
+    ''' </summary>
+    Public Function OnFileDialog(ByVal path As String) As Dialogs
+        Steps.Enqueue(Function(f)
+                          Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                          If f.GetType().Name <> "DialogForm" OrElse name Is Nothing Then Return Nothing
+                          Return Sub()
+                                     name.Text = path
+                                     f.AcceptButton.PerformClick()
+                                 End Sub
+                      End Function)
+        Return Me
+    End Function
+
     ''' <summary>True when every step has run; otherwise fails with the messages seen.</summary>
     Public Sub AssertDone()
         Assert.True(Steps.Count = 0, "Steps left; messages: " & String.Join(" | ", Messages))
+        Assert.True(Thrown.Count = 0, "Thrown in a step: " & String.Join(" | ", Thrown))
     End Sub
 
     ''' <summary>
@@ -152,12 +170,21 @@ Public Class Dialogs
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If newest Is Nothing Then Idle = 0 : Exit Sub
+        ' Not before the window is shown: Load may still run, letting the tick in through DoEvents.
+        If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(newest)) Then Exit Sub
         If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
             Idle = 0
             Steps.Dequeue()
-            newest.BeginInvoke(act)
+            ' Mono keeps what a BeginInvoke'd delegate throws to itself; it is noted here instead.
+            newest.BeginInvoke(Sub()
+                                   Try
+                                       act()
+                                   Catch ex As Exception
+                                       Thrown.Add(ex.ToString())
+                                   End Try
+                               End Sub)
             Exit Sub
         End If
         Idle += 1
