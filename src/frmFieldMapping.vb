@@ -269,7 +269,9 @@ Public Class frmFieldMapping
             wBrowse.FileDialog(wTextBox, CStr(3), "c:\")
             ' Nothing happens when the text box comes back empty.
             If wTextBox.Text <> "" Then
-                Dim wFileName As String = FileFunctions.GetFilename(wTextBox.Text)
+                ' Copied under the upper-case name that the lists and mappings use, so Purge and
+                ' Merge find the file where file names are case-sensitive.
+                Dim wFileName As String = UCase(FileFunctions.GetFilename(wTextBox.Text))
                 FileFunctions.CopyFiletoDirectory(ActApp.ActFramework.SupplementalFileManager.Workgroup.Path & "\Templates\" & wFileName, wTextBox.Text)
                 'now populate the form with a watch line for all the variables so we can match them to the data points in the system.
                 AutoPopulateForm(UCase(Trim(wFileName)), ActApp.ActFramework.SupplementalFileManager.Workgroup.Path & "\Templates", False)
@@ -343,6 +345,11 @@ Public Class frmFieldMapping
 
     Private Sub btnPurgeForm_Click(sender As System.Object, e As System.EventArgs) Handles btnPurgeForm.Click
         'this routine deletes all the templates on the form when requested
+        ' Without a chosen form there are no mappings to delete, and deleting "Templates\" would throw.
+        If Trim(cboFormName.Text) = "" Then
+            MessageBox.Show("You need to Select a PDF Form First", "Missing Selection")
+            Exit Sub
+        End If
         If MessageBox.Show("Delete All Mappings for this Form?", "Are you sure?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             Dim i As Integer = 0
             Try

@@ -23,6 +23,12 @@ Public Class frmPDFMerge
 
     Private Sub btnMerge_Click(sender As System.Object, e As System.EventArgs) Handles btnMerge.Click
         Dim wEmailFile As String = ""
+        ' Without a template each contact's merge only fails into the log, yet the run would end
+        ' with "Merge Successful".
+        If Trim(cboFormName.Text) = "" Then
+            MessageBox.Show("You need to Select a PDF Template First", "Missing Selection")
+            Exit Sub
+        End If
         If cbCreateEmail.Checked Then
             If Trim(txtEmailTemplate.Text) = "" Then
                 If MessageBox.Show("No Email Template Selected, No text will be in the body of the email", "Are You Sure?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then
@@ -46,9 +52,9 @@ Public Class frmPDFMerge
         wPath = wPath.Replace(".PDF", "")
 
         If myPreferences.PDFCreateNewFolder Then
-            ' The folder is named form, date, then time, e.g. "<work dir>\W9-yyyyMMdd-hhmmss". The
-            ' "hh" pattern gives the hour on a 12-hour clock.
-            wPath = Trim(myPreferences.PDFWorkDirectory) & "\" & wPath & "-" & Format(Now, "yyyyMMdd") & "-" & Format(Now, "hhmmss")
+            ' The folder is named form, date, then time, e.g. "<work dir>\W9-yyyyMMdd-HHmmss", on a
+            ' 24-hour clock so that an afternoon's folder is not named as the morning's.
+            wPath = Trim(myPreferences.PDFWorkDirectory) & "\" & wPath & "-" & Format(Now, "yyyyMMdd-HHmmss")
             FileFunctions.CreateFolder(wPath)
         Else
             ' An empty path makes MergePDF write straight into PDFWorkDirectory.
@@ -106,9 +112,9 @@ Public Class frmPDFMerge
         ElseIf (Trim(cContact.LastName) = "") And Not (Trim(cContact.FirstName) = "") Then
             wOutFileName &= " " & cContact.FirstName
         Else
-            ' With no name, a timestamp to the second is used, so two unnamed contacts merged
-            ' within one second share a name.
-            wOutFileName &= " " & Format(Now, "yyyyMMddhhmmss")
+            ' With no name, a timestamp to the second (24-hour clock) is used, so two unnamed
+            ' contacts merged within one second share a name.
+            wOutFileName &= " " & Format(Now, "yyyyMMddHHmmss")
         End If
 
         Dim wOutFilePath As String

@@ -6,9 +6,13 @@ Namespace Scripting
 
     Public Class FileSystemObject
 
-        ''' <summary>Deletes a file. A read-only file is deleted only when force is True.</summary>
+        ''' <summary>
+        ''' Deletes a file; throws when there is none (the runtime's "File not found"). A read-only file is
+        ''' deleted only when force is True.
+        ''' </summary>
         Public Sub DeleteFile(path As String, force As Boolean)
-            If File.Exists(path) AndAlso (File.GetAttributes(path) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
+            If Not File.Exists(path) Then Throw New FileNotFoundException("File not found", path)
+            If (File.GetAttributes(path) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                 If Not force Then Throw New UnauthorizedAccessException("Permission denied: " & path)
                 File.SetAttributes(path, File.GetAttributes(path) And Not FileAttributes.ReadOnly)
             End If
