@@ -6,6 +6,9 @@ Imports System.IO
 ''' </summary>
 Public Class PdfTests
 
+    ''' <summary>W9 filled for Alice Baker: her mapped fields, the user's own name as Signer (My Record), Notes unmapped.</summary>
+    Private Shared ReadOnly AliceW9 As String() = {"First Name=Alice", "Last Name=Baker", "Company=Baker Bakery", "City=Austin", "E-mail=alice@baker.example", "Signer=Chris Martin", "Notes="}
+
     ''' <summary>The field mappings saved in the database, as "FORM/PDF field=contact field", sorted.</summary>
     Private Shared Function Mappings(ByVal s As Session) As String()
         Dim table = s.Database().Elements("table").Single(Function(t) t.@name = "tblKCIPDFMap")
@@ -26,6 +29,15 @@ Public Class PdfTests
                               End Sub)
         s.Click("Tools", "PDF Merge Setup")
         d.AssertDone()
+    End Sub
+
+    ''' <summary>Chooses W9.PDF on Field Mapping Setup and maps it by name with Reset Form.</summary>
+    Private Shared Sub ResetW9(ByVal d As Dialogs)
+        d.OnForm(Of frmFieldMapping)(Sub(f)
+                                         f.cboFormName.SelectedItem = "W9.PDF"
+                                         f.btnResetForm.PerformClick()
+                                     End Sub)
+        d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
     End Sub
 
     ''' <summary>The message boxes seen, each by the start of its text.</summary>
@@ -49,11 +61,7 @@ Public Class PdfTests
         Dim work As String = Directory.CreateDirectory(Path.Combine(s.Data, "Work")).FullName
         Using d As New Dialogs
             OnFieldMapping(s, d, Sub(x)
-                                     x.OnForm(Of frmFieldMapping)(Sub(f)
-                                                                      f.cboFormName.SelectedItem = "W9.PDF"
-                                                                      f.btnResetForm.PerformClick()
-                                                                  End Sub)
-                                     x.Answer(DialogResult.Yes).Answer(DialogResult.OK)
+                                     ResetW9(x)
                                      x.OnForm(Of frmFieldMapping)(Sub(f)
                                                                       f.cboPDFField.SelectedItem = "Signer"
                                                                       f.cboACTField.Text = "Contact"
@@ -165,11 +173,7 @@ Public Class PdfTests
                         Dim w9 As String() = {"W9.PDF/City=TBL_CONTACT.BUSINESS_CITY", "W9.PDF/Company=TBL_CONTACT.COMPANYNAME", "W9.PDF/E-mail=TBL_CONTACT.BUSINESS_EMAIL", "W9.PDF/First Name=TBL_CONTACT.FIRSTNAME", "W9.PDF/Last Name=TBL_CONTACT.LASTNAME"}
                         Using d As New Dialogs
                             OnFieldMapping(s, d, Sub(x)
-                                                     x.OnForm(Of frmFieldMapping)(Sub(f)
-                                                                                      f.cboFormName.SelectedItem = "W9.PDF"
-                                                                                      f.btnResetForm.PerformClick()
-                                                                                  End Sub)
-                                                     x.Answer(DialogResult.Yes).Answer(DialogResult.OK)
+                                                     ResetW9(x)
                                                      x.OnForm(Of frmFieldMapping)(Sub(f)
                                                                                       afterOne = Mappings(s)
                                                                                       f.btnExit.PerformClick()
@@ -208,7 +212,7 @@ Public Class PdfTests
                         Dim log As String() = Logged(Path.Combine(s.Data, "eventlog"), Sub() AssertMessages(Merge(s, Function(f) f.optCurrentContact, False, True), "Merge Successful"))
                         Dim pdf As String = Path.Combine(work, "W9 Baker_Alice.PDF")
                         Assert.Equal({pdf}, Directory.GetFileSystemEntries(work))
-                        Assert.Equal({"First Name=Alice", "Last Name=Baker", "Company=Baker Bakery", "City=Austin", "E-mail=alice@baker.example", "Signer=Chris Martin", "Notes="}, Fields(pdf))
+                        Assert.Equal(AliceW9, Fields(pdf))
                         ' Nothing here can open a PDF: Mono's start of it fails, and the failure is logged.
                         Assert.Single(log, Function(e) e.Contains("Source: frmPDFMerge_btnMerge"))
                     End Sub)
@@ -228,7 +232,7 @@ Public Class PdfTests
                         Dim alice As String = Path.Combine(folder, "W9 Baker_Alice.PDF")
                         Dim carmen As String = Path.Combine(folder, "W9 Diaz_Carmen.PDF")
                         Assert.Equal({alice, carmen}, Directory.GetFiles(folder).OrderBy(Function(f) f))
-                        Assert.Equal({"First Name=Alice", "Last Name=Baker", "Company=Baker Bakery", "City=Austin", "E-mail=alice@baker.example", "Signer=Chris Martin", "Notes="}, Fields(alice))
+                        Assert.Equal(AliceW9, Fields(alice))
                         Assert.Equal({"First Name=Carmen", "Last Name=Diaz", "Company=Diaz Design", "City=Denver", "E-mail=carmen@diaz.example", "Signer=Chris Martin", "Notes="}, Fields(carmen))
                         Dim histories = s.Database().Elements("table").Single(Function(t) t.@name = "TBL_CONTACT").Elements("record").
                             SelectMany(Function(r) r.Elements("history").Select(Function(h) r.@FULLNAME & ": " & h.@regarding & " [" & h.@attachment & "] " & h.@file.Replace("\", "/")))
