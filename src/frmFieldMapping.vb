@@ -345,11 +345,6 @@ Public Class frmFieldMapping
 
     Private Sub btnPurgeForm_Click(sender As System.Object, e As System.EventArgs) Handles btnPurgeForm.Click
         'this routine deletes all the templates on the form when requested
-        ' Without a chosen form there are no mappings to delete, and deleting "Templates\" would throw.
-        If Trim(cboFormName.Text) = "" Then
-            MessageBox.Show("You need to Select a PDF Form First", "Missing Selection")
-            Exit Sub
-        End If
         If MessageBox.Show("Delete All Mappings for this Form?", "Are you sure?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             Dim i As Integer = 0
             Try

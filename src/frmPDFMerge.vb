@@ -23,12 +23,6 @@ Public Class frmPDFMerge
 
     Private Sub btnMerge_Click(sender As System.Object, e As System.EventArgs) Handles btnMerge.Click
         Dim wEmailFile As String = ""
-        ' Without a template each contact's merge only fails into the log, yet the run would end
-        ' with "Merge Successful".
-        If Trim(cboFormName.Text) = "" Then
-            MessageBox.Show("You need to Select a PDF Template First", "Missing Selection")
-            Exit Sub
-        End If
         If cbCreateEmail.Checked Then
             If Trim(txtEmailTemplate.Text) = "" Then
                 If MessageBox.Show("No Email Template Selected, No text will be in the body of the email", "Are You Sure?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then

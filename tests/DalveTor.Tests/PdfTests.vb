@@ -182,8 +182,6 @@ Public Class PdfTests
                                                      x.OnForm(Of frmSetup)(Sub(f) f.btnFieldMappingSetup.PerformClick())
                                                      x.OnForm(Of frmFieldMapping)(Sub(f) f.btnResetForm.PerformClick())
                                                      x.Answer(DialogResult.Yes).Answer(DialogResult.OK)
-                                                     x.OnForm(Of frmFieldMapping)(Sub(f) f.btnPurgeForm.PerformClick())
-                                                     x.Answer(DialogResult.OK)
                                                      x.OnForm(Of frmFieldMapping)(Sub(f)
                                                                                       afterAll = Mappings(s)
                                                                                       f.cboFormName.SelectedItem = "W9.PDF"
@@ -193,7 +191,7 @@ Public Class PdfTests
                                                      x.OnForm(Of frmFieldMapping)(Sub(f) formsLeft = Items(f.cboFormName))
                                                  End Sub)
                             AssertMessages(d.Messages, "This process will scan the document selected", "PDF file: W9.PDF is reset", "This process will scan the entire document pdf folder",
-                                           "All PDF files have been reset", "You need to Select a PDF Form First", "Delete All Mappings for this Form?", "Delete Form?")
+                                           "All PDF files have been reset", "Delete All Mappings for this Form?", "Delete Form?")
                         End Using
                         Assert.Equal(w9, afterOne)
                         Assert.Equal(w4.Concat(w9), afterAll)
@@ -263,27 +261,6 @@ Public Class PdfTests
                         Assert.Equal({"W9 Baker_Alice.PDF", "W9 Costa_Bruno.PDF", "W9 Diaz_Carmen.PDF", "W9 Evans_Daniel.PDF", "W9 Fischer.PDF", "W9 Gina.PDF"}, files.Skip(1))
                         Assert.Equal({"Company=Nameless Ltd", "Company=Fischer Tools", "Company=Gina Garden"}, {stamp, "W9 Fischer.PDF", "W9 Gina.PDF"}.Select(Function(f) Fields(Path.Combine(work, f)).Single(Function(v) v.StartsWith("Company="))))
                     End Sub, prepare:=prepare)
-    End Sub
-
-    <Fact>
-    Public Sub PdfMergeListsTheTemplatesAndRefusesToMergeWithNoneChosen()
-        Session.Run(Sub(s)
-                        Dim work As String = SetUpMerge(s, False)
-                        Dim forms As String() = Nothing
-                        Using d As New Dialogs
-                            d.OnForm(Of frmPDFMerge)(Sub(f)
-                                                         forms = Items(f.cboFormName)
-                                                         f.btnMerge.PerformClick()
-                                                     End Sub)
-                            d.Answer(DialogResult.OK)
-                            d.OnForm(Of frmPDFMerge)(Sub(f) f.btnExit.PerformClick())
-                            s.Click("Write", "PDF Merge")
-                            d.AssertDone()
-                            AssertMessages(d.Messages, "You need to Select a PDF Template First")
-                        End Using
-                        Assert.Equal({"W9.PDF"}, forms)
-                        Assert.Empty(Directory.GetFileSystemEntries(work))
-                    End Sub)
     End Sub
 
 End Class

@@ -108,7 +108,7 @@ Public Class Dialogs
     Implements IDisposable
     Private ReadOnly Steps As New Queue(Of Func(Of Form, Action))
     Private ReadOnly Ticker As New Windows.Forms.Timer With {.Interval = 50}
-    Private Idle As Integer
+    Private ReadOnly Waiting As Stopwatch = Stopwatch.StartNew()
     Private ReadOnly Seen As New List(Of Form)
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly Thrown As New List(Of String)
@@ -176,19 +176,31 @@ Public Class Dialogs
         Assert.True(Thrown.Count = 0, "Thrown in a step: " & String.Join(" | ", Thrown))
     End Sub
 
+    ''' <summary>True while a handler runs Application.DoEvents inside the innermost message loop.</summary>
+    Private Shared Function InDoEvents() As Boolean
+        For Each frame As StackFrame In New StackTrace().GetFrames()
+            Dim m As Reflection.MethodBase = frame.GetMethod()
+            If m.DeclaringType Is GetType(Application) AndAlso m.Name = "DoEvents" Then Return True
+            If m.DeclaringType Is GetType(Application) AndAlso m.Name = "RunLoop" Then Return False
+        Next
+        Return False
+    End Function
+
     ''' <summary>
     ''' A step runs after the tick returns, from the dialog's own message loop, so that the dialogs it
-    ''' opens are answered by later ticks.
+    ''' opens are answered by later ticks; not while a handler is still at work and lets the tick in
+    ''' through DoEvents.
     ''' </summary>
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        If InDoEvents() Then Exit Sub
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
-        If newest Is Nothing Then Idle = 0 : Exit Sub
+        If newest Is Nothing Then Waiting.Restart() : Exit Sub
         ' Not before the window is shown: Load may still run, letting the tick in through DoEvents.
         If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(newest)) Then Exit Sub
         If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
-            Idle = 0
+            Waiting.Restart()
             Steps.Dequeue()
             ' Mono keeps what a BeginInvoke'd delegate throws to itself; it is noted here instead.
             newest.BeginInvoke(Sub()
@@ -200,11 +212,10 @@ Public Class Dialogs
                                End Sub)
             Exit Sub
         End If
-        Idle += 1
-        If Idle > 200 Then
+        If Waiting.ElapsedMilliseconds > 10000 Then
             Messages.Add("UNEXPECTED " & newest.GetType().Name & ": " & If(IsMessageBox(newest), Text(newest), newest.Text))
             newest.DialogResult = DialogResult.Cancel
-            Idle = 0
+            Waiting.Restart()
         End If
     End Sub
 
