@@ -41,6 +41,7 @@ Public Class Session
                                 Finally
                                     s.App?.Close()
                                     s.App?.Dispose()
+                                    Directory.Delete(s.Data, True)
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
@@ -159,6 +160,8 @@ Public Class Dialogs
     ''' as a user does: types the full path into its file name box and presses its Open (Save) button.
     ''' </summary>
     Public Function OnFileDialog(ByVal path As String) As Dialogs
+        ' Mono's file dialog opens on the desktop folder when the start folder is not there ("c:\").
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Steps.Enqueue(Function(f)
                           Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                           If f.GetType().Name <> "DialogForm" OrElse name Is Nothing Then Return Nothing
