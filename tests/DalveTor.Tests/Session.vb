@@ -152,6 +152,8 @@ Public Class Dialogs
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If newest Is Nothing Then Idle = 0 : Exit Sub
+        ' Not before the window is shown: Load may still run, letting the tick in through DoEvents.
+        If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(newest)) Then Exit Sub
         If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
