@@ -219,7 +219,7 @@ Public Class frmPDFMerge
         Catch ex As Exception
             ' On failure the body stays empty, and the placeholder pass below runs on an empty
             ' string.
-            EventLog.LogIt(ex.Message & " " & wSource, "frmPDFMerge_LoadEmailBody")
+            EventLog.LogIt(ex.Message & " " & CStr(wSource), "frmPDFMerge_LoadEmailBody")
         End Try
 
         Dim wSystemFieldValue, wStringValue As String
