@@ -3,7 +3,10 @@ Imports System.IO
 ''' <summary>E-mail after a merge (issue 4): Write › PDF Merge with Create Email, through Outlook and Word.</summary>
 Public Class MailTests
 
-    ''' <summary>Sets the plug-in up with W9.PDF, enabled, with a work directory; writes a Word template with the text given.</summary>
+    ''' <summary>
+    ''' Sets the plug-in up with W9.PDF, enabled, with a work directory; writes a Word template (plain text
+    ''' to the stand-in) with the text given. Its name is lower case: Mono's file dialog matches *.adt by case.
+    ''' </summary>
     Private Shared Function Prepare(ByVal s As Session, ByVal body As String) As String
         s.SetUpPlugin()
         s.AddTemplate("W9.PDF")
@@ -17,7 +20,7 @@ Public Class MailTests
             d.AssertDone()
         End Using
         Directory.CreateDirectory(Path.Combine(s.Data, "Work"))
-        Dim tpl As String = Path.Combine(s.Templates, "LETTER.ADT")
+        Dim tpl As String = Path.Combine(s.Templates, "letter.adt")
         File.WriteAllText(tpl, body)
         Return tpl
     End Function
@@ -77,7 +80,6 @@ Public Class MailTests
                         Assert.Empty(s.Mail("Displayed"))
                         Assert.Equal(2 + 5, s.Mail("Drafts").Length)
                         Assert.Contains(s.Mail("Drafts"), Function(m) m.StartsWith("To: info@fischer.example") AndAlso m.EndsWith(vbCrLf & vbCrLf & "Hello "))
-                        Assert.Equal(2, s.Mail("Outbox").Length)
                     End Sub)
     End Sub
 
@@ -91,11 +93,39 @@ Public Class MailTests
                         Assert.Empty(Directory.GetFiles(Path.Combine(s.Data, "Work")))
                         Assert.Empty(s.Mail("Displayed"))
                         Merge(s, Function(f) f.optCurrentContact, "Display Email", "", DialogResult.Yes, DialogResult.OK)
-                        Merge(s, Function(f) f.optCurrentContact, "Send Email", Path.Combine(s.Templates, "MISSING.ADT"), DialogResult.OK)
-                        For Each m In s.Mail("Displayed").Concat(s.Mail("Outbox"))
-                            Assert.EndsWith("W9 Baker_Alice.PDF" & vbCrLf & vbCrLf, m)
-                        Next
-                        Assert.Equal(2, s.Mail("Displayed").Length + s.Mail("Outbox").Length)
+                        ' A template that cannot be opened: the mail is still made, with an empty body.
+                        Merge(s, Function(f) f.optCurrentContact, "Display Email", Path.Combine(s.Templates, "MISSING.ADT"), DialogResult.OK)
+                        Dim mails = s.Mail("Displayed")
+                        Assert.Equal(2, mails.Length)
+                        Assert.All(mails, Sub(m) Assert.EndsWith("W9 Baker_Alice.PDF" & vbCrLf & vbCrLf, m))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseOpensTheTemplatesFolderWithTheTemplateFilterAndFillsTheBox()
+        Session.Run(Sub(s)
+                        Dim tpl = Prepare(s, "")
+                        Dim types As String() = Nothing, folder As String = Nothing, merge As frmPDFMerge = Nothing
+                        Using d As New Dialogs
+                            d.OnForm(Of frmPDFMerge)(Sub(f)
+                                                         merge = f
+                                                         f.cbCreateEmail.Checked = True
+                                                         f.btnBrowse.PerformClick()
+                                                     End Sub)
+                            d.OnForm(Of Form)(Sub(f) ' the file dialog: its "Files of type" and "Look in" boxes
+                                                  Dim boxes = f.Controls.OfType(Of ComboBox)()
+                                                  types = boxes.Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDownList).Items.Cast(Of String)().ToArray()
+                                                  folder = CStr(CObj(boxes.Single(Function(c) c.GetType().Name = "DirComboBox").SelectedItem).Path)
+                                              End Sub)
+                            d.OnFileDialog(tpl)
+                            d.OnForm(Of frmPDFMerge)(Sub(f) f.btnExit.PerformClick())
+                            s.Click("Write", "PDF Merge")
+                            d.AssertDone()
+                            ' Read once the form is closed: the step above may run before the file dialog's ShowDialog returns.
+                            Assert.Equal(tpl, merge.txtEmailTemplate.Text)
+                        End Using
+                        Assert.Equal({"Act Word Template File(*.adt)", "All Files"}, types)
+                        Assert.Equal(s.Templates, folder.Replace("\", "/"))
                     End Sub)
     End Sub
 

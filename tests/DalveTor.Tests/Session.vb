@@ -41,6 +41,7 @@ Public Class Session
                                 Finally
                                     s.App?.Close()
                                     s.App?.Dispose()
+                                    Directory.Delete(s.Data, True)
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
@@ -108,9 +109,10 @@ Public Class Dialogs
     Implements IDisposable
     Private ReadOnly Steps As New Queue(Of Func(Of Form, Action))
     Private ReadOnly Ticker As New Windows.Forms.Timer With {.Interval = 50}
-    Private Idle As Integer
+    Private ReadOnly Waiting As Stopwatch = Stopwatch.StartNew()
     Private ReadOnly Seen As New List(Of Form)
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Thrown As New List(Of String)
 
     Public Sub New()
         AddHandler Ticker.Tick, AddressOf Tick
@@ -134,39 +136,89 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>
+    ''' Types text into the next VB InputBox (on Mono a plain Form with one TextBox) and presses
+    ''' OK; its prompt goes to Messages.
+    ''' </summary>
+    Public Function Input(ByVal text As String) As Dialogs
+        Steps.Enqueue(Function(f) If(f.GetType() Is GetType(Form), Sub()
+                                                                       Messages.Add(f.Controls.OfType(Of Label)().Single().Text)
+                                                                       f.Controls.OfType(Of TextBox)().Single().Text = text
+                                                                       f.DialogResult = DialogResult.OK
+                                                                   End Sub, Nothing))
+        Return Me
+    End Function
+
     ''' <summary>Acts on the next modal window of type T.</summary>
     Public Function OnForm(Of T As Form)(ByVal action As Action(Of T)) As Dialogs
         Steps.Enqueue(Function(f) If(TypeOf f Is T, Sub() action(CType(f, T)), Nothing))
         Return Me
     End Function
 
+    ''' <summary>
+    ''' Chooses a file in the next file dialog (Mono's own window of an OpenFileDialog or SaveFileDialog)
+    ''' as a user does: types the full path into its file name box and presses its Open (Save) button.
+    ''' </summary>
+    Public Function OnFileDialog(ByVal path As String) As Dialogs
+        ' Mono's file dialog opens on the desktop folder when the start folder is not there ("c:\").
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+        Steps.Enqueue(Function(f)
+                          Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                          If f.GetType().Name <> "DialogForm" OrElse name Is Nothing Then Return Nothing
+                          Return Sub()
+                                     name.Text = path
+                                     f.AcceptButton.PerformClick()
+                                 End Sub
+                      End Function)
+        Return Me
+    End Function
+
     ''' <summary>True when every step has run; otherwise fails with the messages seen.</summary>
     Public Sub AssertDone()
         Assert.True(Steps.Count = 0, "Steps left; messages: " & String.Join(" | ", Messages))
+        Assert.True(Thrown.Count = 0, "Thrown in a step: " & String.Join(" | ", Thrown))
     End Sub
+
+    ''' <summary>True while a handler runs Application.DoEvents inside the innermost message loop.</summary>
+    Private Shared Function InDoEvents() As Boolean
+        For Each frame As StackFrame In New StackTrace().GetFrames()
+            Dim m As Reflection.MethodBase = frame.GetMethod()
+            If m.DeclaringType Is GetType(Application) AndAlso m.Name = "DoEvents" Then Return True
+            If m.DeclaringType Is GetType(Application) AndAlso m.Name = "RunLoop" Then Return False
+        Next
+        Return False
+    End Function
 
     ''' <summary>
     ''' A step runs after the tick returns, from the dialog's own message loop, so that the dialogs it
-    ''' opens are answered by later ticks.
+    ''' opens are answered by later ticks; not while a handler is still at work and lets the tick in
+    ''' through DoEvents.
     ''' </summary>
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        If InDoEvents() Then Exit Sub
         Dim newest As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
-        If newest Is Nothing Then Idle = 0 : Exit Sub
+        If newest Is Nothing Then Waiting.Restart() : Exit Sub
         ' Not before the window is shown: Load may still run, letting the tick in through DoEvents.
         If Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(newest)) Then Exit Sub
         If Not Seen.Contains(newest) Then Seen.Add(newest)
         Dim act As Action = If(Steps.Count > 0, Steps.Peek()(newest), Nothing)
         If act IsNot Nothing Then
-            Idle = 0
+            Waiting.Restart()
             Steps.Dequeue()
-            newest.BeginInvoke(act)
+            ' Mono keeps what a BeginInvoke'd delegate throws to itself; it is noted here instead.
+            newest.BeginInvoke(Sub()
+                                   Try
+                                       act()
+                                   Catch ex As Exception
+                                       Thrown.Add(ex.ToString())
+                                   End Try
+                               End Sub)
             Exit Sub
         End If
-        Idle += 1
-        If Idle > 200 Then
+        If Waiting.ElapsedMilliseconds > 10000 Then
             Messages.Add("UNEXPECTED " & newest.GetType().Name & ": " & If(IsMessageBox(newest), Text(newest), newest.Text))
             newest.DialogResult = DialogResult.Cancel
-            Idle = 0
+            Waiting.Restart()
         End If
     End Sub
 
