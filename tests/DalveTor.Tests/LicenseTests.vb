@@ -39,21 +39,12 @@ Public Class LicenseTests
         Return Keys.Select(Function(k) CStr(Registry.LocalMachine.OpenSubKey(k).GetValue("InstallDate"))).ToArray()
     End Function
 
-    ''' <summary>
-    ''' Sets the plug-in up, then ticks Load Enhancement (and Show Splash Screen) in Setup as a user
-    ''' does: the first setup leaves both off.
-    ''' </summary>
+    ''' <summary>Sets the plug-in up with Load Enhancement (and Show Splash Screen) ticked, as a user does.</summary>
     Private Shared Sub Enable(ByVal s As Session, Optional ByVal splash As Boolean = False)
-        s.SetUpPlugin()
-        Using d As New Dialogs
-            d.OnForm(Of frmSetup)(Sub(f)
-                                      f.cbLoadEnhancement.Checked = True
-                                      f.cbShowSplashScreen.Checked = splash
-                                      f.btnExit.PerformClick()
-                                  End Sub)
-            s.Click("Tools", "PDF Merge Setup")
-            d.AssertDone()
-        End Using
+        s.SetUpPlugin(Sub(f)
+                          f.cbLoadEnhancement.Checked = True
+                          f.cbShowSplashScreen.Checked = splash
+                      End Sub)
     End Sub
 
     ''' <summary>Opens PDF Merge and leaves it with Exit.</summary>

@@ -8,17 +8,11 @@ Public Class MailTests
     ''' to the stand-in) with the text given. Its name is lower case: Mono's file dialog matches *.adt by case.
     ''' </summary>
     Private Shared Function Prepare(ByVal s As Session, ByVal body As String) As String
-        s.SetUpPlugin()
+        s.SetUpPlugin(Sub(f)
+                          f.txtPDFWorkDirectory.Text = Path.Combine(s.Data, "Work")
+                          f.cbLoadEnhancement.Checked = True
+                      End Sub)
         s.AddTemplate("W9.PDF")
-        Using d As New Dialogs
-            d.OnForm(Of frmSetup)(Sub(f)
-                                      f.txtPDFWorkDirectory.Text = Path.Combine(s.Data, "Work")
-                                      f.cbLoadEnhancement.Checked = True
-                                      f.btnExit.PerformClick()
-                                  End Sub)
-            s.Click("Tools", "PDF Merge Setup")
-            d.AssertDone()
-        End Using
         Directory.CreateDirectory(Path.Combine(s.Data, "Work"))
         Dim tpl As String = Path.Combine(s.Templates, "letter.adt")
         File.WriteAllText(tpl, body)

@@ -73,18 +73,22 @@ Public Class Session
     End Sub
 
     ''' <summary>
-    ''' Sets the plug-in up as a user does in PDF Merge Setup: creates the custom tables, picks the
-    ''' administrator (which creates the default system fields) and closes, which saves the preferences.
+    ''' Sets the plug-in up as a user does in PDF Merge Setup: creates the custom tables, picks Chris
+    ''' Martin as administrator (which creates the default system fields), sets the preferences that
+    ''' setup sets and closes, which saves them. The first setup leaves Load Enhancement off.
     ''' </summary>
-    Public Sub SetUpPlugin(Optional ByVal admin As String = "Chris Martin")
+    Public Sub SetUpPlugin(Optional ByVal setup As Action(Of frmSetup) = Nothing)
         Using d As New Dialogs
             d.Answer(DialogResult.Yes)
             For i As Integer = 1 To 3
                 d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
             Next
-            d.OnForm(Of frmSetup)(Sub(f) f.cboACTAdministrator.Text = admin)
+            d.OnForm(Of frmSetup)(Sub(f) f.cboACTAdministrator.Text = "Chris Martin")
             d.Answer(DialogResult.Yes)
-            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
+            d.OnForm(Of frmSetup)(Sub(f)
+                                      setup?.Invoke(f)
+                                      f.btnExit.PerformClick()
+                                  End Sub)
             Click("Tools", "PDF Merge Setup")
             d.AssertDone()
         End Using
