@@ -24,23 +24,13 @@ Public Class MailTests
     ''' clicks Merge, answers the message boxes, then Exit; returns the messages.
     ''' </summary>
     Private Shared Function Merge(ByVal s As Session, ByVal range As Func(Of frmPDFMerge, RadioButton), ByVal process As String, ByVal template As String, ParamArray answers As DialogResult()) As List(Of String)
-        Using d As New Dialogs
-            d.OnForm(Of frmPDFMerge)(Sub(f)
-                                         f.cboFormName.Text = "W9.PDF"
-                                         range(f).Checked = True
-                                         f.cbCreateEmail.Checked = True
-                                         f.cboEmailProcess.Text = process
-                                         f.txtEmailTemplate.Text = template
-                                         f.btnMerge.PerformClick()
-                                     End Sub)
-            For Each a In answers
-                d.Answer(a)
-            Next
-            d.OnForm(Of frmPDFMerge)(Sub(f) f.btnExit.PerformClick())
-            s.Click("Write", "PDF Merge")
-            d.AssertDone()
-            Return d.Messages
-        End Using
+        Return s.Merge(Sub(f)
+                           f.cboFormName.Text = "W9.PDF"
+                           range(f).Checked = True
+                           f.cbCreateEmail.Checked = True
+                           f.cboEmailProcess.Text = process
+                           f.txtEmailTemplate.Text = template
+                       End Sub, answers)
     End Function
 
     Private Shared Function Recipients(ByVal mails As String()) As String()

@@ -84,21 +84,13 @@ Public Class PdfTests
     ''' that is another job) and merges; returns the messages seen.
     ''' </summary>
     Private Shared Function Merge(ByVal s As Session, ByVal contacts As Func(Of frmPDFMerge, RadioButton), ByVal attach As Boolean, ByVal open As Boolean) As List(Of String)
-        Using d As New Dialogs
-            d.OnForm(Of frmPDFMerge)(Sub(f)
-                                         f.cboFormName.SelectedItem = "W9.PDF"
-                                         contacts(f).Checked = True
-                                         f.cbCreateEmail.Checked = False
-                                         f.cbPDFAttachHistory.Checked = attach
-                                         f.cbOpenPDF.Checked = open
-                                         f.btnMerge.PerformClick()
-                                     End Sub)
-            d.Answer(DialogResult.OK)
-            d.OnForm(Of frmPDFMerge)(Sub(f) f.btnExit.PerformClick())
-            s.Click("Write", "PDF Merge")
-            d.AssertDone()
-            Return d.Messages
-        End Using
+        Return s.Merge(Sub(f)
+                           f.cboFormName.SelectedItem = "W9.PDF"
+                           contacts(f).Checked = True
+                           f.cbCreateEmail.Checked = False
+                           f.cbPDFAttachHistory.Checked = attach
+                           f.cbOpenPDF.Checked = open
+                       End Sub, DialogResult.OK)
     End Function
 
     ''' <summary>A filled PDF's fields, read back through the PDF4NET stand-in, as "name=value".</summary>

@@ -94,6 +94,26 @@ Public Class Session
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Opens Write › PDF Merge, sets its options as a user does, clicks Merge, answers the message boxes,
+    ''' then Exit; returns the messages.
+    ''' </summary>
+    Public Function Merge(ByVal options As Action(Of frmPDFMerge), ByVal ParamArray answers As DialogResult()) As List(Of String)
+        Using d As New Dialogs
+            d.OnForm(Of frmPDFMerge)(Sub(f)
+                                         options(f)
+                                         f.btnMerge.PerformClick()
+                                     End Sub)
+            For Each a As DialogResult In answers
+                d.Answer(a)
+            Next
+            d.OnForm(Of frmPDFMerge)(Sub(f) f.btnExit.PerformClick())
+            Click("Write", "PDF Merge")
+            d.AssertDone()
+            Return d.Messages
+        End Using
+    End Function
+
     ''' <summary>Copies a template of the test data into the workgroup's Templates folder.</summary>
     Public Sub AddTemplate(ByVal name As String)
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name), Path.Combine(Templates, name))
