@@ -36,6 +36,7 @@ Module EventLog
 
         Catch ex As Exception
         End Try
+        objEventLog.Dispose()
     End Sub
     ''' <summary>
     ''' Every failure is swallowed here, so logging never throws into the calling code. Entries are
@@ -63,6 +64,7 @@ Module EventLog
 
             Catch ex As Exception
             End Try
+            objEventLog.Dispose()
         Catch ex As Exception
         End Try
     End Sub

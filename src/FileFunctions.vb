@@ -43,18 +43,20 @@ Module FileFunctions
     End Function
 
     ''' <summary>
-    ''' A path without an extension is taken as a folder. DirectoryInfo.Delete without recursion
-    ''' throws if the folder still holds files.
+    ''' Deletes every file in the folder wDirPath. The folder and its subfolders stay.
     ''' </summary>
     Public Function DeleteFilesinDirectory(ByVal wDirPath As String) As Boolean
         Dim xfs As New CFileSystem(wDirPath)
-        xfs.Delete()
-
+        For Each wFile As String In IO.Directory.GetFiles(xfs.FullName)
+            IO.File.Delete(wFile)
+        Next
+        Return True
 
     End Function
     Public Function DeleteFile(ByVal wFilePath As String) As Boolean
         Dim fs As New Scripting.FileSystemObject
         fs.DeleteFile(wFilePath, True)
+        Return True
     End Function
     Public Function ClearDirectory(ByVal wDirPath As String) As Boolean
         Dim fs As New Scripting.FileSystemObject
@@ -91,9 +93,8 @@ Module FileFunctions
         Dim myTmp = wSourcePath
         wNum = Len(Dir(myTmp))
         myDirectory = Mid(myTmp, 1, Len(myTmp) - wNum)
-        ' The destination is cut by the length of the source file name, so both paths must end in
-        ' names of the same length.
-        myDestDirectory = Mid(wDestinationPath, 1, Len(wDestinationPath) - wNum)
+        ' The destination's own last name is cut off, keeping its folder with the separator.
+        myDestDirectory = Mid(wDestinationPath, 1, Len(wDestinationPath) - Len(GetFilename(wDestinationPath)))
         myTmp = myDirectory
         Dim myFile As String = Dir(myTmp)
 

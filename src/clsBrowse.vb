@@ -29,7 +29,7 @@ Public Class clsBrowse
 
         Select Case wFileType
             Case BrowseFileType.ConfigFile
-                Return "Configuration File (*.config)|*.exe|All files|*.*"
+                Return "Configuration File (*.config)|*.config|All files|*.*"
             Case BrowseFileType.TextFile
                 Return "Text File(*.txt)|*.txt|All Files|*.*"
             Case BrowseFileType.PDFFile
@@ -59,7 +59,8 @@ Public Class clsBrowse
             FolderBrowserDialog1.SelectedPath = wStartPath
         End If
 
-        FolderBrowserDialog1.ShowDialog()
+        ' Cancel chooses nothing, whatever folder the dialog was preset to.
+        If FolderBrowserDialog1.ShowDialog() <> DialogResult.OK Then Return ""
 
         If (FolderBrowserDialog1.SelectedPath <> "") And (FolderBrowserDialog1.SelectedPath <> "OpenFileDialog1") Then
             wTextBox.Text = FolderBrowserDialog1.SelectedPath

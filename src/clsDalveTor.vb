@@ -117,6 +117,7 @@ Public Class clsDalveTor
             mySplash = Nothing
 
         Catch ex As Exception
+            EventLog.LogIt(ex.Message, "clsDalveTor_AddTabsToAct")
         End Try
 
         Try

@@ -197,9 +197,10 @@ Public Class clsKCIPDFMap
                     ' Lets the UI process messages between rows while a long list is being filled.
                     System.Windows.Forms.Application.DoEvents()
                 Next
+                GetListView = True
             End If
         Catch ex As Exception
-
+            EventLog.LogIt(ex.Message, "clsKCIPDFMap_GetListView")
         End Try
 
     End Function
@@ -230,6 +231,7 @@ Public Class clsKCIPDFMap
                 ' This local T hides the class field T, so only the first entry of the result is
                 ' read.
                 Dim T As Act.Framework.CustomEntities.CustomSubEntity = CustomEntityList.Item(0)
+                GetFormVariable = True
 
                 Try
                     PDFFieldName = T.Fields("KCIPDFMap.PDFFieldName")
@@ -318,10 +320,12 @@ Public Class clsKCIPDFMap
                 c = CustomEntityList(0)
                 c = SetRecord(c)
                 c.Update()
+                SaveRecord = True
             End If
         Catch ex As Exception
-            ' A new mapping is created only here. Any exception in the Try, whether from the
-            ' lookup, from reading item 0 or from updating an existing record, leads to this path.
+            ' A new mapping is created only here, when the lookup or reading item 0 failed. An
+            ' existing record that failed to update is not duplicated: that error goes to the caller.
+            If c IsNot Nothing Then Throw
             c = cSOLVALIAMaps.CreateCustomEntity
             c = SetRecord(c)
             ' This is called again so that cList holds the admin contact list for SetContacts. If
@@ -329,6 +333,7 @@ Public Class clsKCIPDFMap
             AssignAdminRecord()
             c.SetContacts(cList)
             c.Update()
+            SaveRecord = True
         End Try
 
 

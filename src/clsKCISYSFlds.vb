@@ -227,8 +227,9 @@ Public Class clsKCISYSFlds
 
     ''' <summary>
     ''' Updates the first row matching ACTFieldDisplay. If the query or indexing throws, for example
-    ''' because no row matches, a new row is created instead. If the query returns Nothing, nothing
-    ''' is written.
+    ''' because no row matches, a new row is created instead; a matching row that fails to update
+    ''' throws to the caller. If the query returns Nothing, nothing is written. Returns True once a
+    ''' row is written.
     ''' </summary>
     Public Function SaveRecord() As Boolean
 
@@ -239,6 +240,7 @@ Public Class clsKCISYSFlds
         cContact = AdminRecord
 
         cSOLVALIASysFields = ActApp.ActFramework.CustomEntities.GetSubEntityManager(Of tblKCISYSFlds)(Descriptor)
+        Dim oSOLVALIASysFields As CustomSubEntity = Nothing
 
         Try
 
@@ -259,7 +261,6 @@ Public Class clsKCISYSFlds
 
             If (Not CustomEntityList Is Nothing) Then
 
-                Dim oSOLVALIASysFields As CustomSubEntity
                 oSOLVALIASysFields = CustomEntityList(0)
 
                 ' Query succeeded. The variable contains the newly queried field data.
@@ -267,12 +268,15 @@ Public Class clsKCISYSFlds
 
                 ' Update the field data back to the database.
                 oSOLVALIASysFields.Update()
+                SaveRecord = True
 
 
             End If
 
         Catch ex As Exception
-            ' Exceptions raised inside this Catch are not handled here and reach the caller.
+            ' Exceptions raised inside this Catch are not handled here and reach the caller, as
+            ' does the failure of a matching row, which is not duplicated.
+            If oSOLVALIASysFields IsNot Nothing Then Throw
             Dim NewoSOLVALIASysFields As CustomSubEntity
             NewoSOLVALIASysFields = cSOLVALIASysFields.CreateCustomEntity
 
@@ -282,6 +286,7 @@ Public Class clsKCISYSFlds
             AssignAdminRecord()
             NewoSOLVALIASysFields.SetContacts(cList)
             NewoSOLVALIASysFields.Update()
+            SaveRecord = True
 
         End Try
     End Function

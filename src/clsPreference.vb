@@ -162,7 +162,7 @@ Public Class clsPreference
         Try
 
             strFieldName = "FULLNAME"
-            opType = OperatorEnum.Contains
+            opType = OperatorEnum.EqualTo
             strSearchValue = AdminUser
 
 
@@ -174,8 +174,8 @@ Public Class clsPreference
                                         colType, opType, strSearchValue)}, True)
 
             oContSel = lkFWK.GetContacts
-            ' Only the first contact returned is used. Because the match is Contains, any contact
-            ' whose full name includes AdminUser as a substring can be returned.
+            ' Only the first contact returned is used: one whose full name equals AdminUser, not
+            ' one whose name merely includes it.
             AdminRecord = oContSel(0)
 
         Catch ex As Exception
@@ -360,7 +360,7 @@ Public Class clsPreference
 
                 strFieldName = "FULLNAME"
                 strFieldName2 = "COMPANYNAME"
-                opType = OperatorEnum.Contains
+                opType = OperatorEnum.EqualTo
                 strSearchValue = MyRecord.FullName
 
                 ' In Visual Basic, comparing a String to Nothing is also true for an empty string.
@@ -385,7 +385,7 @@ Public Class clsPreference
                     colType2 = ActApp.ActFramework.Lookups.GetCriteriaColumn("TBL_CONTACT", strFieldName2, True)
 
 
-                    ' When a company is set, both the full name and the company must contain the
+                    ' When a company is set, both the full name and the company must equal the
                     ' user's values. This narrows the match to contacts at the same company.
                     lkFWK = ActApp.ActFramework.Lookups.LookupContactsReplace( _
                                        New Act.Framework.Lookups.Criteria() _
@@ -412,8 +412,7 @@ Public Class clsPreference
                 oContSel = Nothing
             End Try
 
-            ' Any failure in this block, including having no linked record, falls to the catch.
-            ' That catch is the only path that creates a record.
+            ' Having no linked record falls to the catch, the only path that creates a record.
             Try
                 mySortCriteria(0) = New SortCriteria(MySubEntitiesMgr.GetCustomEntityFieldDescriptor("SOLVALIASetup.PDFLoadEnhancement"), System.ComponentModel.ListSortDirection.Descending)
                 myEnts = MySubEntitiesMgr.GetCustomSubEntities(MyRecord, mySortCriteria)
@@ -423,8 +422,10 @@ Public Class clsPreference
                     ent.Update()
                 End If
             Catch ex As Exception
-                ' The new record is linked to every contact the lookup returned, not only to
-                ' MyRecord.
+                ' A linked record that failed to update is not duplicated, and a record that the
+                ' failed lookup could link to no contact is not made: both go to the outer catch.
+                If ent IsNot Nothing OrElse oContSel Is Nothing Then Throw
+                ' The new record is linked to the contacts of the user's exact name and company.
                 ent = MySubEntitiesMgr.CreateCustomEntity
                 ent = SetRecord(ent)
                 ent.SetContacts(oContSel)
@@ -473,7 +474,7 @@ Public Class clsPreference
 
                 strFieldName = "FULLNAME"
                 strFieldName2 = "COMPANYNAME"
-                opType = OperatorEnum.Contains
+                opType = OperatorEnum.EqualTo
                 strSearchValue = AdminRecord.FullName
 
                 ' As in SaveRecord, a blank or missing company gives a lookup on full name alone.
@@ -519,7 +520,7 @@ Public Class clsPreference
             End Try
 
             Try
-                mySortCriteria(0) = New SortCriteria(MySubEntitiesMgr.GetCustomEntityFieldDescriptor("SOLVALIASetup.Load Enhancement"), System.ComponentModel.ListSortDirection.Descending)
+                mySortCriteria(0) = New SortCriteria(MySubEntitiesMgr.GetCustomEntityFieldDescriptor("SOLVALIASetup.PDFLoadEnhancement"), System.ComponentModel.ListSortDirection.Descending)
                 myEnts = MySubEntitiesMgr.GetCustomSubEntities(AdminRecord, mySortCriteria)
                 If Not myEnts Is Nothing Then
                     ent = myEnts.Item(0)

@@ -154,7 +154,7 @@ Public Class frmFieldMapping
 
             Next i
         Catch ex As Exception
-
+            EventLog.LogIt(ex.Message, "frmFieldMapping_LoadFields")
         End Try
 
     End Sub
@@ -314,10 +314,11 @@ Public Class frmFieldMapping
     Private Sub dgGrid_SelectionChanged(sender As Object, e As System.EventArgs) Handles dgGrid.SelectionChanged
         Try
             'use the datagrid to populate the form. Note that when in 'edit', the contents of the form are refreshed from the datagridview by design
-            Dim wIndex As Integer = cboPDFField.FindStringExact(CStr(dgGrid.SelectedRows(0).Cells(0).Value))
+            ' The entry added for the row shown before is taken back first, so it is not found below.
             If DropDownAdded = True Then
                 RemoveItemItemFromDropDown()
             End If
+            Dim wIndex As Integer = cboPDFField.FindStringExact(CStr(dgGrid.SelectedRows(0).Cells(0).Value))
             ' With the filter on, mapped fields are left out of the PDF list. The selected row's
             ' field is then added only to show it, and DropDownAdded marks it for later removal.
             If wIndex <> -1 Then
@@ -345,6 +346,11 @@ Public Class frmFieldMapping
 
     Private Sub btnPurgeForm_Click(sender As System.Object, e As System.EventArgs) Handles btnPurgeForm.Click
         'this routine deletes all the templates on the form when requested
+        ' Refused on a subscriber (sync) database, as a single delete is.
+        If ActApp.ActFramework.ActDatabase.IsSubscriber Then
+            MessageBox.Show("This is a subscriber / Sync Database,  You cannot delete a proposal in this environment", "Process Check", MessageBoxButtons.OK)
+            Exit Sub
+        End If
         If MessageBox.Show("Delete All Mappings for this Form?", "Are you sure?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             Dim i As Integer = 0
             Try
@@ -354,7 +360,8 @@ Public Class frmFieldMapping
                     Dim entity As tblKCIPDFMap = DirectCast(MappingBindingSource.Current, tblKCIPDFMap)
                     MappingBindingSource.Remove(entity)
                 Next i
-            Catch
+            Catch ex As Exception
+                EventLog.LogIt(ex.Message, "frmFieldMapping_btnPurgeForm_Click")
             End Try
         End If
         ' This prompt is asked whatever was answered above, so the file and its mappings can be

@@ -19,6 +19,8 @@ Public Class frmPDFMerge
     Private myPadFilePath As String = ""
     Private mySupplimentFilePath As String = ""
     Private MyMap As clsKCISYSFlds
+    ''' <summary>Set by MergePDF when a contact's merge fails; btnMerge_Click reports it.</summary>
+    Private MergeFailed As Boolean
 #End Region
 
     Private Sub btnMerge_Click(sender As System.Object, e As System.EventArgs) Handles btnMerge.Click
@@ -55,6 +57,7 @@ Public Class frmPDFMerge
             wPath = ""
         End If
 
+        MergeFailed = False
         If optCurrentLookup.Checked Then
             cList = ActApp.ApplicationState.CurrentContactList
             ' The loop variable is the class field cContact, which MergePDF reads, so each call
@@ -75,23 +78,28 @@ Public Class frmPDFMerge
             Next
         Else
             MessageBox.Show("You need to Select a range of Contacts First", "Missing Selection")
+            Exit Sub
         End If
 
         If cbOpenPDF.Checked Then
             Try
-                ' If no contact was merged, wEmailFile is still empty and the start fails. That
-                ' failure is only logged, and the success message still shows.
+                ' If the last contact's merge failed, there is no file to start. That failure is
+                ' only logged.
                 Process.Start(wEmailFile)
             Catch ex As Exception
                 EventLog.LogIt(ex.Message, "frmPDFMerge_btnMerge")
             End Try
         End If
-        MessageBox.Show("Merge Successful", "LanviTia PDF Merge")
+        If MergeFailed Then
+            MessageBox.Show("Merge Failed for one or more contacts", "LanviTia PDF Merge")
+        Else
+            MessageBox.Show("Merge Successful", "LanviTia PDF Merge")
+        End If
     End Sub
 
     ''' <summary>
-    ''' Fills the selected template for cContact and returns the output path. The path is returned
-    ''' even when filling, attaching or emailing failed, since those errors are only logged.
+    ''' Fills the selected template for cContact and returns the output path. A failure to fill or
+    ''' attach is logged and sets MergeFailed; an emailing failure is only logged.
     ''' </summary>
     Private Function MergePDF(ByVal wPath As String) As String
         Dim wOutFileName As String = cboFormName.Text
@@ -181,6 +189,7 @@ Public Class frmPDFMerge
             End If
         Catch ex As Exception
             EventLog.LogIt(ex.Message, "frmPDFMerge_btnMerge")
+            MergeFailed = True
         End Try
         Return wOutFilePath
     End Function
@@ -220,6 +229,8 @@ Public Class frmPDFMerge
             ' On failure the body stays empty, and the placeholder pass below runs on an empty
             ' string.
             EventLog.LogIt(ex.Message & " " & CStr(wSource), "frmPDFMerge_LoadEmailBody")
+            ' Quit also closes the template if it was opened, so no Word is left running.
+            If oApp IsNot Nothing Then CType(oApp, Word._Application).Quit()
         End Try
 
         Dim wSystemFieldValue, wStringValue As String
@@ -361,8 +372,8 @@ Public Class frmPDFMerge
     End Sub
 
     Private Sub SetOptions()
-        If Not InitialLoad Then cbCreateEmail.Checked = myPreferences.CreateEmail
         cbCreateEmail.Checked = True
+        If Not InitialLoad Then cbCreateEmail.Checked = myPreferences.CreateEmail
         cbCreateEmail.Visible = True
         lblCreateEmail.Visible = True
         ' For lookup or all-contacts runs the open-PDF option is hidden and cleared, since only

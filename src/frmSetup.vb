@@ -22,8 +22,9 @@ Public Class frmSetup
     Dim myInternetConnection As Boolean
 
     Private Sub btnFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPDFTemplateDirectory.Click
-        FolderBrowserDialog1.ShowDialog()
-        txtPDFTemplateDirectory.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            txtPDFTemplateDirectory.Text = FolderBrowserDialog1.SelectedPath
+        End If
 
     End Sub
 
@@ -371,14 +372,13 @@ Public Class frmSetup
         ' made. Any change between here and UnlockDatabase must keep a path that reaches the
         ' unlock.
         ActApp.ActFramework.Database.LockDatabase(Act.Framework.DatabaseLockReason.Import)
-
-        If wCreateTable = True Then
-            entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCISETUP, "SOLVALIASetup", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIA Setup Stores App Variables")
-        Else
-            entity = pDescriptor
-        End If
-
         Try
+            If wCreateTable = True Then
+                entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCISETUP, "SOLVALIASetup", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIA Setup Stores App Variables")
+            Else
+                entity = pDescriptor
+            End If
+
             ' If entity is Nothing, reading Name throws, the outer Catch logs it, and no fields
             ' are added.
             If entity.Name <> "" Then
@@ -498,14 +498,13 @@ Public Class frmSetup
 
         Dim entity As Act.Framework.CustomEntities.CustomEntityDescriptor
         ActApp.ActFramework.Database.LockDatabase(Act.Framework.DatabaseLockReason.Import)
-
-        If wCreateTable = True Then
-            entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCIPDFMap, "KCIPDFMap", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIA PDF Map Stores Mapping of Fields")
-        Else
-            entity = pDescriptor
-        End If
-
         Try
+            If wCreateTable = True Then
+                entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCIPDFMap, "KCIPDFMap", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIA PDF Map Stores Mapping of Fields")
+            Else
+                entity = pDescriptor
+            End If
+
             If entity.Name <> "" Then
 
                 Dim newFieldDesc As New Act.Framework.Database.FieldDescriptor("test", "test", entity, Act.Framework.Database.FieldDataType.Text)
@@ -605,14 +604,13 @@ Public Class frmSetup
 
         Dim entity As Act.Framework.CustomEntities.CustomEntityDescriptor
         ActApp.ActFramework.Database.LockDatabase(Act.Framework.DatabaseLockReason.Import)
-
-        If wCreateTable = True Then
-            entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCISYSFLDS, "KCISYSFLDS", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIASysFlds Stores Mapping of System Fields")
-        Else
-            entity = pDescriptor
-        End If
-
         Try
+            If wCreateTable = True Then
+                entity = ActApp.ActFramework.CustomEntities.CreateCustomSubEntity(glbTBLKCISYSFLDS, "KCISYSFLDS", Act.Framework.CustomEntities.ParentEntity.Contact, True, "SOLVALIASysFlds Stores Mapping of System Fields")
+            Else
+                entity = pDescriptor
+            End If
+
             If entity.Name <> "" Then
 
                 Dim newFieldDesc As New Act.Framework.Database.FieldDescriptor("test", "test", entity, Act.Framework.Database.FieldDataType.Text)
@@ -725,8 +723,9 @@ Public Class frmSetup
     End Sub
 
     Private Sub btnPDFWorkDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPDFWorkDirectory.Click
-        FolderBrowserDialog1.ShowDialog()
-        txtPDFWorkDirectory.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            txtPDFWorkDirectory.Text = FolderBrowserDialog1.SelectedPath
+        End If
     End Sub
 
     ''' <summary>
@@ -748,7 +747,7 @@ Public Class frmSetup
             ' An exception inside the loop ends it quietly, and names already added stay in the
             ' list.
             Try
-                For i = 0 To (myResultList.Count)
+                For i = 0 To (myResultList.Count - 1)
                     myResult = myResultList.Item(i)
                     cboACTAdministrator.Items.Add(myResult.FullName)
                 Next

@@ -196,12 +196,13 @@ Public Class frmSystemFields
         If MessageBox.Show("This resets this setup to factory Defaults.", "Are You Sure?", MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.Yes Then
             Try
                 Dim I As Integer = 0
-                For I = 0 To dgGrid.Rows.Count
+                ' From the last row back, so that a removal shifts no row still to come and every
+                ' row is removed.
+                For I = dgGrid.Rows.Count - 1 To 0 Step -1
                     ' Lets the grid catch up on the previous removal before the next row is
                     ' selected.
                     Application.DoEvents()
-                    ' Selecting the row moves MappingBindingSource.Current to it, which is what
-                    ' the next two lines remove.
+                    ' The next two lines remove MappingBindingSource.Current, one row a pass.
                     dgGrid.Rows(I).Selected = True
                     Dim mtblSysFlds As tblKCISYSFlds = CType(MappingBindingSource.Current, tblKCISYSFlds)
                     MappingBindingSource.Remove(mtblSysFlds)
@@ -214,7 +215,7 @@ Public Class frmSystemFields
                     MappingBindingSource.Remove(mtblSysFlds)
                     Me.Refresh()
                 Catch ex1 As Exception
-                    EventLog.LogIt(ex.Message, "frmSystemFields_btnReset_Click_DeleteRows")
+                    EventLog.LogIt(ex1.Message, "frmSystemFields_btnReset_Click_DeleteRows")
                 End Try
             End Try
             Application.DoEvents()

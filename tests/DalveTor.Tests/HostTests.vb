@@ -76,6 +76,29 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub ATableThatCannotBeCreatedLeavesTheDatabaseUnlockedForTheNext()
+        ' An earlier table holds the alias of the map table, so creating that one fails.
+        Dim prepare = Sub(s As Session)
+                          Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
+                          db.Add(<table name="tblOldMap" alias="KCIPDFMap" parent="Contact"/>)
+                          db.Save(Path.Combine(s.Data, "crm.xml"))
+                      End Sub
+        Session.Run(Sub(s)
+                        Using d As New Dialogs
+                            d.Answer(DialogResult.Yes)
+                            For i As Integer = 1 To 3
+                                d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
+                            Next
+                            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
+                            s.Click("Tools", "PDF Merge Setup")
+                            d.AssertDone()
+                        End Using
+                        Assert.Null(Table(s, "tblKCIPDFMap"))
+                        Assert.Equal(5, Table(s, "tblKCISYSFlds").Elements("column").Count())
+                    End Sub, prepare:=prepare)
+    End Sub
+
+    <Fact>
     Public Sub SetupWithoutTablesClosesOnNo()
         Session.Run(Sub(s)
                         Using d As New Dialogs
@@ -188,6 +211,27 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub TheUsersSettingsAndTheAdministratorAreTheContactsOfExactlyThatName()
+        ' Chris Martinez, of the same company and listed first, has a name that holds Chris Martin's.
+        Dim prepare = Sub(s As Session)
+                          Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
+                          db.Element("table").Element("record").AddBeforeSelf(<record id="8" FULLNAME="Chris Martinez" FIRSTNAME="Chris" LASTNAME="Martinez" COMPANYNAME="Harbor Office Supply"/>)
+                          db.Save(Path.Combine(s.Data, "crm.xml"))
+                      End Sub
+        Session.Run(Sub(s)
+                        s.SetUpPlugin()
+                        Dim rows As Integer
+                        Using d As New Dialogs
+                            InSystemFields(d, Sub(f) rows = f.dgGrid.Rows.Count)
+                            s.Click("Tools", "PDF Merge Setup")
+                            d.AssertDone()
+                        End Using
+                        Assert.Equal("1", Table(s, "tblSOLVALIASetup").Elements("record").Single().@contacts)
+                        Assert.Equal(7, rows)
+                    End Sub, prepare:=prepare)
+    End Sub
+
+    <Fact>
     Public Sub SystemFieldsSaveAddsOrUpdatesAndRefusesEmptyInputs()
         Session.Run(Sub(s)
                         s.SetUpPlugin()
@@ -228,6 +272,11 @@ Public Class HostTests
                                                   f.cboACTField.Text = "Company"
                                                   f.txtSystemField.Text = "Firm"
                                                   f.btnSave.PerformClick()
+                                                  ' Listed after most defaults: Reset from the first row must remove it too.
+                                                  f.cboACTField.Text = "Web Site"
+                                                  f.txtSystemField.Text = "Site"
+                                                  f.btnSave.PerformClick()
+                                                  f.dgGrid.CurrentCell = f.dgGrid.Rows(0).Cells(0)
                                                   f.btnReset.PerformClick()
                                               End Sub, DialogResult.Yes, DialogResult.Yes)
                             s.Click("Tools", "PDF Merge Setup")

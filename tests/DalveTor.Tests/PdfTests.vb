@@ -194,6 +194,37 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub DeleteFormIsRefusedOnASubscriberDatabase()
+        Dim db As XElement = Nothing
+        Session.Run(Sub(s)
+                        s.SetUpPlugin()
+                        s.AddTemplate("W9.PDF")
+                        Using d As New Dialogs
+                            OnFieldMapping(s, d, AddressOf ResetW9)
+                        End Using
+                        db = s.Database()
+                    End Sub)
+        db.SetAttributeValue("subscriber", "true")
+        Session.Run(Sub(s)
+                        s.AddTemplate("W9.PDF")
+                        Dim before As String() = Mappings(s)
+                        Using d As New Dialogs
+                            OnFieldMapping(s, d, Sub(x)
+                                                     x.OnForm(Of frmFieldMapping)(Sub(f)
+                                                                                      f.cboFormName.SelectedItem = "W9.PDF"
+                                                                                      f.btnPurgeForm.PerformClick()
+                                                                                  End Sub)
+                                                     x.Answer(DialogResult.OK)
+                                                 End Sub)
+                            AssertMessages(d.Messages, "This is a subscriber / Sync Database")
+                        End Using
+                        Assert.Equal(5, before.Length)
+                        Assert.Equal(before, Mappings(s))
+                        Assert.True(File.Exists(Path.Combine(s.Templates, "W9.PDF")))
+                    End Sub, prepare:=Sub(s) db.Document.Save(Path.Combine(s.Data, "crm.xml")))
+    End Sub
+
+    <Fact>
     Public Sub MergeFillsTheCurrentContactsPdfAndAFailureToOpenItIsLogged()
         Session.Run(Sub(s)
                         Dim work As String = SetUpMerge(s, False)
@@ -205,6 +236,15 @@ Public Class PdfTests
                         Assert.Equal(AliceW9, Fields(pdf))
                         ' Nothing here can open a PDF: Mono's start of it fails, and the failure is logged.
                         Assert.Single(log, Function(e) e.Contains("Source: frmPDFMerge_btnMerge"))
+                        ' The template gone once chosen: no PDF, and the merge is not called successful.
+                        File.Delete(pdf)
+                        AssertMessages(s.Merge(Sub(f)
+                                                   f.cboFormName.SelectedItem = "W9.PDF"
+                                                   f.cbCreateEmail.Checked = False
+                                                   f.cbOpenPDF.Checked = False
+                                                   File.Delete(Path.Combine(s.Templates, "W9.PDF"))
+                                               End Sub, DialogResult.OK), "Merge Failed for one or more contacts")
+                        Assert.Empty(Directory.GetFileSystemEntries(work))
                     End Sub)
     End Sub
 
