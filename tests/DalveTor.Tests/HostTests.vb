@@ -41,6 +41,23 @@ Public Class HostTests
         d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' Tools › PDF Merge Setup on first use: Yes to setting the tables up, Yes and OK for each of the
+    ''' three, then Exit; returns the messages.
+    ''' </summary>
+    Private Shared Function CreateTablesOnFirstUse(ByVal s As Session) As List(Of String)
+        Using d As New Dialogs
+            d.Answer(DialogResult.Yes)
+            For i As Integer = 1 To 3
+                d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
+            Next
+            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
+            s.Click("Tools", "PDF Merge Setup")
+            d.AssertDone()
+            Return d.Messages
+        End Using
+    End Function
+
     Private Shared Function SystemFields(ByVal s As Session) As String()
         Return Table(s, "tblKCISYSFlds").Elements("record").Select(Function(r) r.@ACTFIELDDISPLAY & "=" & r.@OVERRIDEFIELD).OrderBy(Function(x) x).ToArray()
     End Function
@@ -59,16 +76,7 @@ Public Class HostTests
     <Fact>
     Public Sub SetupOffersTheMissingTablesAndYesCreatesThem()
         Session.Run(Sub(s)
-                        Using d As New Dialogs
-                            d.Answer(DialogResult.Yes)
-                            For i As Integer = 1 To 3
-                                d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
-                            Next
-                            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
-                            s.Click("Tools", "PDF Merge Setup")
-                            d.AssertDone()
-                            Assert.StartsWith("Custom Tables not Setup", d.Messages(0))
-                        End Using
+                        Assert.StartsWith("Custom Tables not Setup", CreateTablesOnFirstUse(s)(0))
                         Dim tables = s.Database().Elements("table").Where(Function(t) t.@parent = "Contact")
                         Assert.Equal({"tblSOLVALIASetup:11", "tblKCIPDFMap:8", "tblKCISYSFlds:5"},
                                      tables.Select(Function(t) t.@name & ":" & t.Elements("column").Count()))
@@ -78,24 +86,11 @@ Public Class HostTests
     <Fact>
     Public Sub ATableThatCannotBeCreatedLeavesTheDatabaseUnlockedForTheNext()
         ' An earlier table holds the alias of the map table, so creating that one fails.
-        Dim prepare = Sub(s As Session)
-                          Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
-                          db.Add(<table name="tblOldMap" alias="KCIPDFMap" parent="Contact"/>)
-                          db.Save(Path.Combine(s.Data, "crm.xml"))
-                      End Sub
         Session.Run(Sub(s)
-                        Using d As New Dialogs
-                            d.Answer(DialogResult.Yes)
-                            For i As Integer = 1 To 3
-                                d.Answer(DialogResult.Yes).Answer(DialogResult.OK)
-                            Next
-                            d.OnForm(Of frmSetup)(Sub(f) f.btnExit.PerformClick())
-                            s.Click("Tools", "PDF Merge Setup")
-                            d.AssertDone()
-                        End Using
+                        CreateTablesOnFirstUse(s)
                         Assert.Null(Table(s, "tblKCIPDFMap"))
                         Assert.Equal(5, Table(s, "tblKCISYSFlds").Elements("column").Count())
-                    End Sub, prepare:=prepare)
+                    End Sub, prepare:=Sub(s) s.SeedWith(Sub(db) db.Add(<table name="tblOldMap" alias="KCIPDFMap" parent="Contact"/>)))
     End Sub
 
     <Fact>
@@ -213,11 +208,8 @@ Public Class HostTests
     <Fact>
     Public Sub TheUsersSettingsAndTheAdministratorAreTheContactsOfExactlyThatName()
         ' Chris Martinez, of the same company and listed first, has a name that holds Chris Martin's.
-        Dim prepare = Sub(s As Session)
-                          Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
-                          db.Element("table").Element("record").AddBeforeSelf(<record id="8" FULLNAME="Chris Martinez" FIRSTNAME="Chris" LASTNAME="Martinez" COMPANYNAME="Harbor Office Supply"/>)
-                          db.Save(Path.Combine(s.Data, "crm.xml"))
-                      End Sub
+        Dim prepare = Sub(s As Session) s.SeedWith(Sub(db) db.Element("table").Element("record").AddBeforeSelf(
+                                                       <record id="8" FULLNAME="Chris Martinez" FIRSTNAME="Chris" LASTNAME="Martinez" COMPANYNAME="Harbor Office Supply"/>))
         Session.Run(Sub(s)
                         s.SetUpPlugin()
                         Dim rows As Integer

@@ -275,12 +275,8 @@ Public Class PdfTests
     <Fact>
     Public Sub MergeOfAllContactsGivesOnePdfPerNonUserNamedByTheNamesThatExist()
         ' Two more contacts: one with only a first name, one with no name.
-        Dim prepare = Sub(s As Session)
-                          Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
-                          db.Element("table").Add(<record id="8" FULLNAME="Gina" FIRSTNAME="Gina" LASTNAME="" COMPANYNAME="Gina Garden"/>,
-                                                  <record id="9" FULLNAME="" FIRSTNAME="" LASTNAME="" COMPANYNAME="Nameless Ltd"/>)
-                          db.Save(Path.Combine(s.Data, "crm.xml"))
-                      End Sub
+        Dim prepare = Sub(s As Session) s.SeedWith(Sub(db) db.Element("table").Add(<record id="8" FULLNAME="Gina" FIRSTNAME="Gina" LASTNAME="" COMPANYNAME="Gina Garden"/>,
+                                                                                   <record id="9" FULLNAME="" FIRSTNAME="" LASTNAME="" COMPANYNAME="Nameless Ltd"/>))
         Session.Run(Sub(s)
                         Dim work As String = SetUpMerge(s, False)
                         Dim started As DateTime = DateTime.Now

@@ -119,6 +119,13 @@ Public Class Session
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name), Path.Combine(Templates, name))
     End Sub
 
+    ''' <summary>Writes the working copy of the CRM database as the seed with a change, for Run's prepare step.</summary>
+    Public Sub SeedWith(ByVal change As Action(Of XElement))
+        Dim db As XElement = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.xml"))
+        change(db)
+        db.Save(Path.Combine(Data, "crm.xml"))
+    End Sub
+
     Public Function Database() As XElement
         Return XDocument.Load(Path.Combine(Data, "crm.xml")).Root
     End Function
