@@ -42,7 +42,7 @@ Public Class frmFieldMapping
     End Enum
 
     ''' <summary>
-    ''' wInitialLoad stays True until loading ends so RemoveItemItemFromDropDown does nothing
+    ''' wInitialLoad stays True until loading ends so RemoveItemFromDropDown does nothing
     ''' meanwhile. MyMap must exist before ClearForm, which may call LoadPDFFieldNames, and that
     ''' reads MyMap.
     ''' </summary>
@@ -80,40 +80,38 @@ Public Class frmFieldMapping
                 Dim CustomEntity As CustomEntityDescriptor = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(Common.glbTBLKCIPDFMap)
                 Dim CustomEntityManager As CustomSubEntityManager(Of tblKCIPDFMap) = ActApp.ActFramework.CustomEntities.GetSubEntityManager(Of tblKCIPDFMap)(CustomEntity)
                 If CustomEntityManager IsNot Nothing Then
-                    Dim ProposalSubEntities As CustomEntityList(Of tblKCIPDFMap) = CustomEntityManager.GetCustomSubEntities(myPreferences.AdminRecord,
+                    Dim MappingSubEntities As CustomEntityList(Of tblKCIPDFMap) = CustomEntityManager.GetCustomSubEntities(myPreferences.AdminRecord,
                              New Act.Shared.Collections.SortCriteria() {New Act.Shared.Collections.SortCriteria(CustomEntityManager.GetCustomEntityFieldDescriptor("PDFFIELDNAME", Act.Framework.MutableEntities.FieldNameType.Friendly), System.ComponentModel.ListSortDirection.Ascending)},
                              New Act.Framework.IFilterCriteria() {New Act.Framework.ComparisonFilterCriteria(CustomEntityManager.GetCustomEntityFieldDescriptor("FORMNAME", Act.Framework.MutableEntities.FieldNameType.Friendly), ComparisonFilterCriteria.Operation.Equals, wFormName)})
 
-                    If ProposalSubEntities IsNot Nothing Then
-                        ' The order these descriptors are added fixes the grid column indexes 0 to
-                        ' 6 used below and in dgGrid_SelectionChanged, and matches FieldListOrder.
-                        ' Adding, removing or reordering one shifts every index.
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.PDFFieldName", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.MyRecordSwitch", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTCombined", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTTable", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTField", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.CustomTable", False))
-                        ProposalSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTFieldDisplay", False))
+                    If MappingSubEntities IsNot Nothing Then
+                        ' The order these descriptors are added fixes the grid column indexes that
+                        ' FieldListOrder names. Adding, removing or reordering one shifts every index.
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.PDFFieldName", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.MyRecordSwitch", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTCombined", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTTable", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTField", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.CustomTable", False))
+                        MappingSubEntities.FieldDescriptors.Add(CustomEntityManager.GetCustomEntityFieldDescriptor("KCIPDFMap.ACTFieldDisplay", False))
 
-                        MappingBindingSource.DataSource = ProposalSubEntities
+                        MappingBindingSource.DataSource = MappingSubEntities
                         dgGrid.DataSource = MappingBindingSource
 
-                        dgGrid.Columns(0).HeaderText = "PDF Field Name"
-                        dgGrid.Columns(5).HeaderText = "Custom Table"
-                        dgGrid.Columns(1).HeaderText = "My Record"
-                        dgGrid.Columns(2).HeaderText = "Full ACT Field"
-                        dgGrid.Columns(3).HeaderText = "ACT Table"
-                        dgGrid.Columns(4).HeaderText = "ACT Field"
-                        dgGrid.Columns(6).HeaderText = "ACT Field"
+                        dgGrid.Columns(FieldListOrder.PDFFieldName).HeaderText = "PDF Field Name"
+                        dgGrid.Columns(FieldListOrder.CustomTable).HeaderText = "Custom Table"
+                        dgGrid.Columns(FieldListOrder.MyRecordSwitch).HeaderText = "My Record"
+                        dgGrid.Columns(FieldListOrder.FullACTField).HeaderText = "Full ACT Field"
+                        dgGrid.Columns(FieldListOrder.ACTTable).HeaderText = "ACT Table"
+                        dgGrid.Columns(FieldListOrder.ACTField).HeaderText = "ACT Field"
+                        dgGrid.Columns(FieldListOrder.ACTFieldDisplay).HeaderText = "ACT Field"
 
-                        ' Columns 2 to 5 are hidden but still read by index. Column 2 is read when
-                        ' a row is selected.
-                        dgGrid.Columns(5).Visible = False
-                        dgGrid.Columns(4).Visible = False
-                        dgGrid.Columns(3).Visible = False
-                        dgGrid.Columns(2).Visible = False
-                        dgGrid.Columns(6).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+                        ' The hidden columns are still read: FullACTField when a row is selected.
+                        dgGrid.Columns(FieldListOrder.CustomTable).Visible = False
+                        dgGrid.Columns(FieldListOrder.ACTField).Visible = False
+                        dgGrid.Columns(FieldListOrder.ACTTable).Visible = False
+                        dgGrid.Columns(FieldListOrder.FullACTField).Visible = False
+                        dgGrid.Columns(FieldListOrder.ACTFieldDisplay).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 
 
                     End If
@@ -218,7 +216,7 @@ Public Class frmFieldMapping
         LoadGrid()
         ' Takes back the entry added only to show a grid row, once it has been saved.
         If DropDownAdded = True Then
-            RemoveItemItemFromDropDown()
+            RemoveItemFromDropDown()
         End If
         cboPDFField.SelectedItem = Nothing
         cboACTField.SelectedItem = Nothing
@@ -239,7 +237,7 @@ Public Class frmFieldMapping
     Dim DropDownAdded As Boolean
     Dim wInitialLoad As Boolean
 
-    Private Sub RemoveItemItemFromDropDown()
+    Private Sub RemoveItemFromDropDown()
         ' FindStringExact returns -1 when the text is not listed. RemoveAt then throws, and the
         ' empty Catch ignores it.
         If cbRemoveSetupItems.Checked And Not wInitialLoad Then
@@ -266,7 +264,7 @@ Public Class frmFieldMapping
         Dim wBrowse As New clsBrowse
         Dim wTextBox As New TextBox
         Try
-            wBrowse.FileDialog(wTextBox, CStr(3), "c:\")
+            wBrowse.FileDialog(wTextBox, clsBrowse.BrowseFileType.PDFFile, "c:\")
             ' Nothing happens when the text box comes back empty.
             If wTextBox.Text <> "" Then
                 ' Copied under the upper-case name that the lists and mappings use, so Purge and
@@ -316,26 +314,26 @@ Public Class frmFieldMapping
             'use the datagrid to populate the form. Note that when in 'edit', the contents of the form are refreshed from the datagridview by design
             ' The entry added for the row shown before is taken back first, so it is not found below.
             If DropDownAdded = True Then
-                RemoveItemItemFromDropDown()
+                RemoveItemFromDropDown()
             End If
-            Dim wIndex As Integer = cboPDFField.FindStringExact(CStr(dgGrid.SelectedRows(0).Cells(0).Value))
+            Dim wIndex As Integer = cboPDFField.FindStringExact(CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.PDFFieldName).Value))
             ' With the filter on, mapped fields are left out of the PDF list. The selected row's
             ' field is then added only to show it, and DropDownAdded marks it for later removal.
             If wIndex <> -1 Then
                 'pdf form field already has an entry in the drop down 
-                cboPDFField.Text = CStr(dgGrid.SelectedRows(0).Cells(0).Value)
+                cboPDFField.Text = CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.PDFFieldName).Value)
                 DropDownAdded = False
             Else
-                cboPDFField.Items.Add(CStr(dgGrid.SelectedRows(0).Cells(0).Value))
-                cboPDFField.Text = CStr(dgGrid.SelectedRows(0).Cells(0).Value)
+                cboPDFField.Items.Add(CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.PDFFieldName).Value))
+                cboPDFField.Text = CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.PDFFieldName).Value)
                 DropDownAdded = True
             End If
-            Dim wMyList As New clsMyList(CStr(dgGrid.SelectedRows(0).Cells(6).Value), CStr(dgGrid.SelectedRows(0).Cells(2).Value))
+            Dim wMyList As New clsMyList(CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.ACTFieldDisplay).Value), CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.FullACTField).Value))
             ' Setting Text on a DropDownList selects the item whose display text matches. If none
             ' matches, nothing is selected.
-            cboACTField.Text = CStr(dgGrid.SelectedRows(0).Cells(6).Value)
+            cboACTField.Text = CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.ACTFieldDisplay).Value)
             ' Only "Y" ticks the box. Any other value, including empty, clears it.
-            If CStr(dgGrid.SelectedRows(0).Cells(1).Value) = "Y" Then
+            If CStr(dgGrid.SelectedRows(0).Cells(FieldListOrder.MyRecordSwitch).Value) = "Y" Then
                 cbUseMyRecord.Checked = True
             Else
                 cbUseMyRecord.Checked = False
