@@ -47,7 +47,7 @@ Public Class frmSystemFields
     End Sub
     ''' <summary>
     ''' With no argument every contact field is listed. With pField only fields of the same type are
-    ''' listed, plus type 5 fields when pField is type 1.
+    ''' listed, plus Currency fields when pField is Decimal.
     ''' </summary>
     Private Sub LoadFields(Optional ByVal pField As DBFieldDescriptor = Nothing)
         Try
@@ -55,7 +55,7 @@ Public Class frmSystemFields
             Dim FieldDescriptors As DBFieldDescriptor() = Nothing
             Dim FieldDescriptor As DBFieldDescriptor = Nothing
             Dim myList As clsMyList
-            FieldDescriptors = CType(ActApp.ActFramework.Contacts, Act.Framework.MutableEntities.MutableEntityManager).GetFieldDescriptors()
+            FieldDescriptors = ActApp.ActFramework.Contacts.GetFieldDescriptors()
             For I = 0 To FieldDescriptors.Length - 1
                 FieldDescriptor = FieldDescriptors(I)
                 ' Shows the display name and keeps the full "Table.Field" name as ItemData, which
@@ -66,7 +66,7 @@ Public Class frmSystemFields
                 Else
                     If FieldDescriptor.ACTFieldType = pField.ACTFieldType Then
                         cboACTField.Items.Add(myList)
-                    ElseIf FieldDescriptor.ACTFieldType = CType(5, FieldDataType) And pField.ACTFieldType = CType(1, FieldDataType) Then
+                    ElseIf FieldDescriptor.ACTFieldType = FieldDataType.Currency And pField.ACTFieldType = FieldDataType.Decimal Then
                         cboACTField.Items.Add(myList)
                     End If
                 End If
@@ -80,14 +80,14 @@ Public Class frmSystemFields
             ' Without an admin record nothing is bound and the grid keeps whatever it showed
             ' before.
             If Not myPreferences.AdminRecord Is Nothing Then
-                Dim SydstedEntityDescriptor As CustomEntities.CustomEntityDescriptor = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(Common.glbTBLKCISYSFLDS)
+                Dim SystemFieldsEntityDescriptor As CustomEntities.CustomEntityDescriptor = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(Common.glbTBLKCISYSFLDS)
                 Dim SystemFieldMgr As CustomEntities.CustomSubEntityManager(Of tblKCISYSFlds) = _
-                    ActApp.ActFramework.CustomEntities.GetSubEntityManager(Of tblKCISYSFlds)(SydstedEntityDescriptor)
+                    ActApp.ActFramework.CustomEntities.GetSubEntityManager(Of tblKCISYSFlds)(SystemFieldsEntityDescriptor)
                 If Not SystemFieldMgr Is Nothing Then
                     ' Rows come back sorted by display name, so a saved entry appears in sorted
                     ' position after the reload.
                     Dim mySortCriteria() As Act.Shared.Collections.SortCriteria = {New Act.Shared.Collections.SortCriteria( _
-                        SystemFieldMgr.GetCustomEntityFieldDescriptor("ACTFIELDDISPLAY", 2), System.ComponentModel.ListSortDirection.Ascending)}
+                        SystemFieldMgr.GetCustomEntityFieldDescriptor("ACTFIELDDISPLAY", MutableEntities.FieldNameType.Friendly), System.ComponentModel.ListSortDirection.Ascending)}
                     Dim CEList As CustomEntities.CustomEntityList(Of tblKCISYSFlds) = _
                         SystemFieldMgr.GetCustomSubEntities(myPreferences.AdminRecord, mySortCriteria, Nothing)
                     If Not CEList Is Nothing Then
