@@ -5,8 +5,8 @@ Module KCIPDFCommon
     ''' Each block calls GetACTDisplayName("") first, then sets the fields, then calls SaveRecord.
     ''' </summary>
     Public Sub AddItems(ByVal MyMap As clsKCISYSFlds)
-        Dim x As New frmStatus
-        x.Show("Defaults being Loaded, Please Wait!!")
+        Dim wStatus As New frmStatus
+        wStatus.Show("Defaults being Loaded, Please Wait!!")
         ' Lets the status form paint before the saves hold the UI thread.
         Application.DoEvents()
         Try
@@ -66,8 +66,8 @@ Module KCIPDFCommon
             ' the status form is still closed.
             Call EventLog.LogIt(ex, "KCIPDFCommon_AddItems")
         End Try
-        x.Close()
-        x = Nothing
+        wStatus.Close()
+        wStatus = Nothing
 
     End Sub
 

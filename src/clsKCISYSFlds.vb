@@ -332,16 +332,16 @@ Public Class clsKCISYSFlds
 
             Dim fullNameField As String = "FULLNAME"
             Dim fullNameConstraint As CriteriaColumn
-            Dim SecondOperator As Act.Framework.Lookups.OperatorEnum = OperatorEnum.EqualTo
-            Dim SecondValue As String = Trim(myPreference.AdminUser)
+            Dim fullNameOperator As Act.Framework.Lookups.OperatorEnum = OperatorEnum.EqualTo
+            Dim fullNameValue As String = Trim(myPreference.AdminUser)
             fullNameConstraint = ActApp.ActFramework.Lookups.GetCriteriaColumn("TBL_CONTACT", fullNameField, True)
             Dim oL As ContactLookup
-            Dim twoCrit() As Act.Framework.Lookups.Criteria = New Act.Framework.Lookups.Criteria() _
+            Dim fullNameCriteria() As Act.Framework.Lookups.Criteria = New Act.Framework.Lookups.Criteria() _
                 {
-            New Act.Framework.Lookups.Criteria(LogicalOperator.None, 0, 0, fullNameConstraint, SecondOperator, SecondValue)
+            New Act.Framework.Lookups.Criteria(LogicalOperator.None, 0, 0, fullNameConstraint, fullNameOperator, fullNameValue)
                 }
 
-            oL = ActApp.ActFramework.Lookups.LookupContactsReplace(twoCrit, True, True)
+            oL = ActApp.ActFramework.Lookups.LookupContactsReplace(fullNameCriteria, True, True)
             cList = oL.GetContacts(Nothing)
             AdminRecord = cList.Item(0)
 

@@ -268,7 +268,7 @@ Public Class frmSetup
 
         Try
             ' Check if the table already exists
-            Dim whyCustomDesc As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCISETUP).Name
+            Dim wTableName As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCISETUP).Name
             If ActApp.ActFramework.Features.IsAllowed(Act.Framework.Features.FeatureManager.Database_DefineFields) = True And ActApp.ActFramework.ActDatabase.IsSubscriber = False Then
                 If MessageBox.Show("Do you want to create the table: " & glbTBLKCISETUP, "Create Entity", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
 
@@ -303,7 +303,7 @@ Public Class frmSetup
 
         Try
             ' Check if the table already exists
-            Dim whyCustomDesc As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCIPDFMap).Name
+            Dim wTableName As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCIPDFMap).Name
             If ActApp.ActFramework.Features.IsAllowed(Act.Framework.Features.FeatureManager.Database_DefineFields) = True And ActApp.ActFramework.ActDatabase.IsSubscriber = False Then
                 If MessageBox.Show("Do you want to create the table: " & glbTBLKCIPDFMap, "Create Entity", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                     ' Call the Create Table Process
@@ -335,7 +335,7 @@ Public Class frmSetup
 
         Try
             ' Check if the table already exists
-            Dim whyCustomDesc As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCISYSFLDS).Name
+            Dim wTableName As String = ActApp.ActFramework.CustomEntities.GetCustomEntityDescriptor(glbTBLKCISYSFLDS).Name
             If ActApp.ActFramework.Features.IsAllowed(Act.Framework.Features.FeatureManager.Database_DefineFields) = True And ActApp.ActFramework.ActDatabase.IsSubscriber = False Then
                 If MessageBox.Show("Do you want to create the table: " & glbTBLKCISYSFLDS, "Create Entity", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                     ' Call the Create Table Process
