@@ -23,8 +23,7 @@ Module FileFunctions
     End Function
     Public Function GetFileVersion(ByVal wFileExePath As String) As String
 
-        Dim myVersion As String = FileVersionInfo.GetVersionInfo(wFileExePath).FileVersion
-        Return myVersion
+        Return FileVersionInfo.GetVersionInfo(wFileExePath).FileVersion
 
     End Function
     Public Function GetFileDirectory(ByVal wFileExePath As String) As String

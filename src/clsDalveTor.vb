@@ -157,10 +157,9 @@ Public Class clsDalveTor
 
     Private Sub ActApp_AfterLogon(ByVal Sender As Object, ByVal e As System.EventArgs)
 
-        Dim mApp As ActApplication = ActApp
-        Dim wVersion() As String = CType(mApp, Control).ProductVersion.Split(".")
+        Dim wVersion() As String = ActApp.ProductVersion.Split(".")
 
-        If wVersion(0).ToString = "21" Or wVersion(0).ToString = "20" Or wVersion(0).ToString = "19" Or wVersion(0).ToString = "18" Then
+        If wVersion(0) = "21" Or wVersion(0) = "20" Or wVersion(0) = "19" Or wVersion(0) = "18" Then
             If InitialContactLoad Then
                 Try
                     AddMenuItem("act-ui://com.act/application/menu/tools/SOLVALIASetup", "PDF Merge Setup", AddressOf ShowSetup)

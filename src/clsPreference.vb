@@ -378,7 +378,7 @@ Public Class clsPreference
                                  Nothing, Nothing, _
                                  colType, _
                                  opType, _
-                                 CType(strSearchValue, Object))}, True)
+                                 strSearchValue)}, True)
                 Else
                     strCompanyName = MyRecord.Company
                     colType = ActApp.ActFramework.Lookups.GetCriteriaColumn("TBL_CONTACT", strFieldName, True)
@@ -394,13 +394,13 @@ Public Class clsPreference
                                                      Nothing, Nothing, _
                                                      colType, _
                                                      opType, _
-                                                     CType(strSearchValue, Object)), _
+                                                     strSearchValue), _
                                              New Act.Framework.Lookups.Criteria( _
                                                      Act.Framework.Lookups.LogicalOperator.BeginGroup, _
                                                      Nothing, Nothing, _
                                                      colType2, _
                                                      opType, _
-                                                     CType(strCompanyName, Object))}, True)
+                                                     strCompanyName)}, True)
 
                 End If
                 oContSel = lkFWK.GetContacts
@@ -489,7 +489,7 @@ Public Class clsPreference
                                  Nothing, Nothing, _
                                  colType, _
                                  opType, _
-                                 CType(strSearchValue, Object))}, True)
+                                 strSearchValue)}, True)
                 Else
                     strCompanyName = AdminRecord.Company
                     colType = ActApp.ActFramework.Lookups.GetCriteriaColumn("TBL_CONTACT", strFieldName, True)
@@ -503,13 +503,13 @@ Public Class clsPreference
                                                      Nothing, Nothing, _
                                                      colType, _
                                                      opType, _
-                                                     CType(strSearchValue, Object)), _
+                                                     strSearchValue), _
                                              New Act.Framework.Lookups.Criteria( _
                                                      Act.Framework.Lookups.LogicalOperator.BeginGroup, _
                                                      Nothing, Nothing, _
                                                      colType2, _
                                                      opType, _
-                                                     CType(strCompanyName, Object))}, True)
+                                                     strCompanyName)}, True)
 
                 End If
                 oContSel = lkFWK.GetContacts

@@ -447,10 +447,8 @@ Public Class frmFieldMapping
             For i = 0 To Document.Form.Fields.Count - 1
                 wStatus.Show("Loading Variables from PDF Form: " & wFileName)
                 Application.DoEvents()
-                Dim wACTField As New clsMyList
-
                 'match the current pdf field to the contact field list - if found then update the variable name with ACT field name
-                wACTField = GetACTFieldDescriptor(Document.Form.Fields(i).Name)
+                Dim wACTField As clsMyList = GetACTFieldDescriptor(Document.Form.Fields(i).Name)
                 ' An empty Name means GetACTFieldDescriptor found no match or failed.
                 If wACTField.Name <> "" Then
                     'item found. If the act field is determined then update and save the variable record
@@ -499,8 +497,7 @@ Public Class frmFieldMapping
             For i As Integer = 0 To aFields.Length - 1
                 aField = aFields(i)
                 If UCase(Trim(aField.DisplayName)) = UCase(Trim(wFieldName)) Then
-                    Dim wMylist2 As New clsMyList(aField.DisplayName, aField.Name)
-                    wMyList = wMylist2
+                    wMyList = New clsMyList(aField.DisplayName, aField.Name)
                     Exit For
                 End If
             Next i

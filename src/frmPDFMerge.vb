@@ -200,7 +200,6 @@ Public Class frmPDFMerge
     ''' name become spaces, so "Id_Status" is matched as "&lt;Id Status&gt;".
     ''' </summary>
     Private Function LoadEmailBody() As String
-        Dim wRet As String = ""
         Dim wBodyText As String = ""
         Dim xContact As Act.Framework.Contacts.Contact
 
@@ -286,9 +285,7 @@ Public Class frmPDFMerge
         oFormWait.Close()
         oFormWait = Nothing
 
-        wRet = wBodyText
-
-        Return wRet
+        Return wBodyText
     End Function
 
     ''' <summary>
