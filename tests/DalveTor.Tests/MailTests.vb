@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>E-mail after a merge (issue 4): Write › PDF Merge with Create Email, through Outlook and Word.</summary>
+''' <summary>E-mail after a merge: Write › PDF Merge with Create Email, through Outlook and Word.</summary>
 Public Class MailTests
 
     ''' <summary>
